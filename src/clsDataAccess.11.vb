@@ -129,7 +129,7 @@ Partial Public Class clsDataAccess
                 If NumAddedGroup > 0 Then   'At least one group gets *re-added* after Box Load
                     Dim DevCond As String = BuildDevCondition("DevType", DevConditionTypes.RelayGroups)
                     If DevCond.Length > 0 Then
-                        Dim SqlRSSU As String = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & eScanState.ChecksComplete & ") AND " & DevCond
+                        Dim SqlRSSU As String = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & ScanStates.StateLoaded & ") AND " & DevCond
                         Dim cmdRSSU As New OleDbCommand(SqlRSSU, dbConn)
                         Dim NumRecUpd As Integer = cmdRSSU.ExecuteNonQuery()
                         cmdRSSU.Dispose()
@@ -353,7 +353,7 @@ Partial Public Class clsDataAccess
                 If NumAdded > 0 Then   'One+ New Entry is *added* after Box Load
                     Dim DevCond As String = BuildDevCondition("DevType", DevConditionTypes.RelayGroups)
                     If DevCond.Length > 0 Then
-                        Dim SqlRSSU As String = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & eScanState.ChecksComplete & ") AND " & DevCond
+                        Dim SqlRSSU As String = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & ScanStates.StateLoaded & ") AND " & DevCond
                         Dim cmdRSSU As New OleDbCommand(SqlRSSU, dbConn)
                         Dim NumRecUpd As Integer = cmdRSSU.ExecuteNonQuery()
                         cmdRSSU.Dispose()
@@ -521,7 +521,7 @@ Partial Public Class clsDataAccess
                     " AS C INNER JOIN BOXES" &
                     " AS B ON C.MacNum=B.MacNum) INNER JOIN NETWORK" &
                     " AS N ON B.MacNum=N.MacNum WHERE (N.EditDHCP=False) AND (N.EditIP <> '0.0.0.0" &
-                    "') AND (B.ScanState=" & eScanState.ChecksComplete & ") ORDER BY C.MacNum, C.Channel"
+                    "') AND (B.ScanState=" & ScanStates.StateLoaded & ") ORDER BY C.MacNum, C.Channel"
                 Dim daGet As New OleDbDataAdapter(sqlCh, dbConn)
                 Dim dsGet As New DataSet
                 daGet.Fill(dsGet, TblChan)
@@ -585,7 +585,7 @@ Partial Public Class clsDataAccess
                         " AS C INNER JOIN BOXES" &
                         " AS B ON C.MacNum=B.MacNum) INNER JOIN NETWORK" &
                         " AS N ON B.MacNum=N.MacNum WHERE (N.EditDHCP=False) AND (N.EditIP <> '0.0.0.0" &
-                        "') AND (B.ScanState=" & eScanState.ChecksComplete & "))"
+                        "') AND (B.ScanState=" & ScanStates.StateLoaded & "))"
                     cmdDel.CommandText = sqlEnt
                     RecsDeleted = cmdDel.ExecuteNonQuery()
                 End If

@@ -461,7 +461,7 @@ Partial Public Class clsDataAccess
                     ' box is flagged.
                     DevCondition = BuildDevCondition("DevType", DevConditionTypes.StaticCache)
                     If DevCondition.Length > 0 Then
-                        StrSQL = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & CStr(ScanStates.UpdateComplete) & _
+                        StrSQL = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & CStr(ScanStates.StateLoaded) & _
                                  ") AND " & DevCondition
                         Cmd = New OleDbCommand(StrSQL, dbConn)
                         CpuUpdateStatus = Cmd.ExecuteNonQuery

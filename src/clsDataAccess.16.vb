@@ -231,7 +231,7 @@ Partial Public Class clsDataAccess
             ' The flagging runs before the data removal so that newly flagged boxes are no longer
             ' GoodConfig and lose their stored data too. Every box on a shared address is flagged,
             ' not just one of each pair.
-            SQLStmt = "UPDATE BOXES AS A SET A.UpdateRequired=False, A.ResetRequired=False, A.ScanState=" & CStr(BoxScanStates.Conflict) _
+            SQLStmt = "UPDATE BOXES AS A SET A.UpdateRequired=False, A.ResetRequired=False, A.ScanState=" & CStr(ScanStates.StateIPConflict) _
                     & " WHERE A.IPAddress IN (SELECT B.IPAddress FROM BOXES AS B WHERE (B.IPAddress=A.IPAddress) AND (B.MacNum <> A.MacNum))"
             cmd = New OleDbCommand(SQLStmt, dbConn)
             LastCount = cmd.ExecuteNonQuery()
@@ -274,7 +274,7 @@ Partial Public Class clsDataAccess
                 Bad = True
             End If
 
-            SQLStmt = "UPDATE BOXES SET UpdateRequired=False, ResetRequired=False, ScanState=" & CStr(BoxScanStates.Unknown)
+            SQLStmt = "UPDATE BOXES SET UpdateRequired=False, ResetRequired=False, ScanState=" & CStr(ScanStates.StateUnknown)
             cmd = New OleDbCommand(SQLStmt, dbConn)
             LastCount = cmd.ExecuteNonQuery()
 
@@ -317,14 +317,14 @@ Partial Public Class clsDataAccess
                 Bad = True
             End If
 
-            SQLStmt = "UPDATE BOXES SET UpdateRequired=False, ResetRequired=False, ScanState=" & CStr(BoxScanStates.Unknown) _
-                    & " WHERE (ScanState <> " & CStr(BoxScanStates.GoodConfig) & ")"
+            SQLStmt = "UPDATE BOXES SET UpdateRequired=False, ResetRequired=False, ScanState=" & CStr(ScanStates.StateUnknown) _
+                    & " WHERE (ScanState <> " & CStr(ScanStates.StateLoaded) & ")"
             cmd = New OleDbCommand(SQLStmt, dbConn)
             LastCount = cmd.ExecuteNonQuery()
 
             ' Only ignored boxes not in GoodConfig are removed, matching the update above, which
             ' leaves GoodConfig boxes and their data untouched.
-            SQLStmt = "DELETE * FROM BOXES WHERE MacNum IN (SELECT MacNum FROM IGNORELIST) AND (ScanState <> " & CStr(BoxScanStates.GoodConfig) & ")"
+            SQLStmt = "DELETE * FROM BOXES WHERE MacNum IN (SELECT MacNum FROM IGNORELIST) AND (ScanState <> " & CStr(ScanStates.StateLoaded) & ")"
             cmd.CommandText = SQLStmt
             LastCount = cmd.ExecuteNonQuery()
 
@@ -359,7 +359,7 @@ Partial Public Class clsDataAccess
 
             Bad = False
 
-            SQLStmt = "UPDATE BOXES SET UpdateRequired=False, ResetRequired=False, ScanState=" & CStr(BoxScanStates.Unknown) _
+            SQLStmt = "UPDATE BOXES SET UpdateRequired=False, ResetRequired=False, ScanState=" & CStr(ScanStates.StateUnknown) _
                     & " WHERE (MacNum='" & FixString(MacNum) & "')"
             cmd = New OleDbCommand(SQLStmt, dbConn)
             LastCount = cmd.ExecuteNonQuery()
@@ -402,7 +402,7 @@ Partial Public Class clsDataAccess
 
             Bad = False
 
-            SQLStmt = "UPDATE BOXES SET IPAddress=?, UpdateRequired=False, ResetRequired=False, ScanState=" & CStr(BoxScanStates.Known) _
+            SQLStmt = "UPDATE BOXES SET IPAddress=?, UpdateRequired=False, ResetRequired=False, ScanState=" & CStr(ScanStates.StateRescan) _
                     & " WHERE MacNum='" & FixString(MacNum) & "'"
             cmd = New OleDbCommand(SQLStmt, dbConn)
             ' A Nothing IPAddr is stored as an empty string.
@@ -424,8 +424,8 @@ Partial Public Class clsDataAccess
             ' still holds CurrentIP and the remaining box would still look conflicted. A Conflict
             ' box at CurrentIP goes back to Known only when no box with a different MacNum still
             ' has that address.
-            SQLStmt = "UPDATE BOXES AS A SET A.UpdateRequired=False, A.ResetRequired=False, A.ScanState=" & CStr(BoxScanStates.Known) _
-                    & " WHERE (A.ScanState=" & CStr(BoxScanStates.Conflict) & ") AND (A.IPAddress=?" _
+            SQLStmt = "UPDATE BOXES AS A SET A.UpdateRequired=False, A.ResetRequired=False, A.ScanState=" & CStr(ScanStates.StateRescan) _
+                    & " WHERE (A.ScanState=" & CStr(ScanStates.StateIPConflict) & ") AND (A.IPAddress=?" _
                     & ") AND (A.IPAddress NOT IN (SELECT B.IPAddress FROM BOXES AS B WHERE (B.MacNum <> A.MacNum)))"
             cmd = New OleDbCommand(SQLStmt, dbConn)
             cmd.Parameters.AddWithValue("CurrentIP", If(CurrentIP, ""))
@@ -562,7 +562,7 @@ Partial Public Class clsDataAccess
 
             ' Rows whose MacNum has no BOXES row at all also match NOT IN, so orphaned data is
             ' deleted along with the data of boxes not in GoodConfig.
-            SQLCond = "WHERE MacNum NOT IN (SELECT MacNum FROM BOXES WHERE ScanState=" & CStr(BoxScanStates.GoodConfig) & ")"
+            SQLCond = "WHERE MacNum NOT IN (SELECT MacNum FROM BOXES WHERE ScanState=" & CStr(ScanStates.StateLoaded) & ")"
 
             SQLStmt = "DELETE * FROM CHANNELS " & SQLCond
             cmd = New OleDbCommand(SQLStmt, dbConn)
@@ -777,7 +777,7 @@ Partial Public Class clsDataAccess
             ' Only boxes still Unknown are deleted; a Known, GoodConfig or Conflict box on the
             ' same address stays. Two Unknown boxes that share an address are both deleted, and
             ' their per-device rows are not touched here.
-            SQLStmt = "DELETE A.* FROM BOXES AS A WHERE (A.ScanState=" & CStr(BoxScanStates.Unknown) _
+            SQLStmt = "DELETE A.* FROM BOXES AS A WHERE (A.ScanState=" & CStr(ScanStates.StateUnknown) _
                     & ") AND (A.IPAddress IN (SELECT B.IPAddress FROM BOXES AS B WHERE (B.IPAddress=A.IPAddress) AND (B.MacNum <> A.MacNum)))"
             cmd = New OleDbCommand(SQLStmt, dbConn)
             LastCount = cmd.ExecuteNonQuery()

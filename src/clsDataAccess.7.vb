@@ -246,7 +246,7 @@ Partial Public Class clsDataAccess : Implements IDisposable
                 TempTable = "GROUPS"
                 TempSQL = "SELECT B.BoxName, B.DevType, C.MacNum, C.Channel, C.dialcode, C.cidname, G.GroupID, G.GroupData " & _
                     "FROM (BOXES AS B INNER JOIN CHANNELS AS C ON B.MacNum=C.MacNum) INNER JOIN GROUPS AS G ON C.MacNum=G.MacNum " & _
-                    "WHERE (" & TempDevCheck & " AND (B.ScanState=" & CStr(ScanStates.Cascaded) & ") AND (G.GroupID='" & FixString(GroupID) & "')) " & _
+                    "WHERE (" & TempDevCheck & " AND (B.ScanState=" & CStr(ScanStates.StateLoaded) & ") AND (G.GroupID='" & FixString(GroupID) & "')) " & _
                     "ORDER BY B.BoxName, C.MacNum, C.Channel"
 
                 Dim myAdapter As OleDbDataAdapter

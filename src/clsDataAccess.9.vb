@@ -273,7 +273,7 @@ Partial Public Class clsDataAccess
                     ' returned. A DHCP unit has no fixed address to match against the subnet. The
                     ' enum is written into the text as its integer value.
                     strSQL = "SELECT N.* FROM NETWORK AS N INNER JOIN BOXES AS B ON N.MacNum=B.MacNum " & _
-                        "WHERE (B.ScanState=" & CStr(CInt(ScanStates.ssFound)) & ") AND (N.EditDHCP=False) AND " & _
+                        "WHERE (B.ScanState=" & CStr(CInt(ScanStates.StateLoaded)) & ") AND (N.EditDHCP=False) AND " & _
                         subnetSQL & " ORDER BY N.MacNum"
                     tableAdapter = New OleDbDataAdapter(strSQL, dbConn)
                     ds = New DataSet
@@ -380,7 +380,7 @@ Partial Public Class clsDataAccess
                         ' Static to DHCP: the box's address is now unknown, so it is marked Reset.
                         ' Its stored box data is removed only if exactly one BOXES row took the
                         ' new state.
-                        strSQL = "UPDATE BOXES SET ScanState=" & CStr(CInt(ScanStates.ssReset)) & _
+                        strSQL = "UPDATE BOXES SET ScanState=" & CStr(CInt(ScanStates.StateRescan)) & _
                              " WHERE (MacNum='" & fixedMacNum & "')"
                         dbCmd = New OleDbCommand(strSQL, dbConn)
                         rowsAff = dbCmd.ExecuteNonQuery()

@@ -368,7 +368,7 @@ Public Class frmAssignNames
             'Setup our conditions to return the specific boxes.
             Dim BoxConds As New VIP102Tool.DataItems.BoxConditions
             BoxConds.UseScanState = True
-            BoxConds.ScanState = VIP102Tool.DataItems.BoxConditions.eScanState.Active
+            BoxConds.ScanState = ScanStates.StateLoaded
 
             Dim boxes As VIP102Tool.DataItems.dbBox()
             Dim numboxes As Integer

@@ -839,7 +839,7 @@ Public Class frmCopySettings
 
             'Limit it to active devices.
             CondObj.UseScanState = True
-            CondObj.ScanState = ScanCodes.Responding
+            CondObj.ScanState = ScanStates.StateLoaded
 
             'Get the devices to be added to the list.
 

@@ -104,7 +104,7 @@ Public Class frmDialCodeLength
                     box_cond.UseScanState = True
                     ' Same filter as SetNumConflicts, so the counts shown match the devices
                     ' updated.
-                    box_cond.ScanState = DataItems.DeviceStateCode.CONFIG_VIP102
+                    box_cond.ScanState = ScanStates.StateLoaded
 
                     bRet = dbAccess.GetBoxes(boxes, nBoxes, box_cond)
 
@@ -168,7 +168,7 @@ Public Class frmDialCodeLength
         Try
             box_cond = New DataItems.BoxConditions
             box_cond.UseScanState = True
-            box_cond.ScanState = DataItems.DeviceStateCode.CONFIG_VIP102
+            box_cond.ScanState = ScanStates.StateLoaded
 
             bRet = dbAccess.GetBoxes(boxes, nBoxes, box_cond)
 

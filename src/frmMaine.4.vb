@@ -6,7 +6,6 @@ Option Explicit On
 #End Region 'Option Statements 
 
 #Region " Imports "
-Imports VIP102Tool.NewEnums
 Imports VIP102Tool.DataItems
 
 #End Region 'Imports

@@ -14,11 +14,6 @@ Partial Public Class frmMaine
     Private Delegate Function RefreshDisplayDelegate(ByVal ClearTreeFirst As Boolean, _
         ByVal RebuildTree As Boolean, ByVal RebuildMenus As Boolean, _
         ByVal SelectCurrent As Boolean) As Boolean
-    Private Delegate Function SetRescanRequiredDelegate(ByVal MacNum As String) As Boolean
-    Private Delegate Function SetResetRequiredDelegate(ByVal IsRequired As Boolean, _
-        ByVal MacNum As String) As Boolean
-    Private Delegate Function SetUpdateRequiredDelegate(ByVal IsRequired As Boolean, _
-        ByVal MacNum As String) As Boolean
 
 #End Region
 

@@ -67,6 +67,20 @@ Partial Public Class frmMaine
     ''' </summary>
     Private Shared m_InitializingDefInstance As Boolean
 
+    ''' <summary>
+    ''' The shared default instance; a new one is built when none exists or the last was disposed.
+    ''' </summary>
+    Public Shared ReadOnly Property DefInstance() As frmMaine
+        Get
+            If m_vb6FormDefInstance Is Nothing OrElse m_vb6FormDefInstance.IsDisposed Then
+                m_InitializingDefInstance = True
+                m_vb6FormDefInstance = New frmMaine()
+                m_InitializingDefInstance = False
+            End If
+            DefInstance = m_vb6FormDefInstance
+        End Get
+    End Property
+
     Public WithEvents MainMenu1 As System.Windows.Forms.MainMenu
     Friend WithEvents tbToolbar As System.Windows.Forms.ToolBar
     Friend WithEvents sbStatusBar As System.Windows.Forms.StatusBar
@@ -79,7 +93,7 @@ Partial Public Class frmMaine
     Friend WithEvents tbButtonScan As System.Windows.Forms.ToolBarButton
     Friend WithEvents PanelWork As System.Windows.Forms.Panel
     Friend WithEvents listHW As System.Windows.Forms.ListView
-    Friend WithEvents MainTabControl As ValcomTabControlEx.ValcomTabControlEx
+    Friend WithEvents MainTabControl As NortavioTabControlEx.NortavioTabControlEx
     Friend WithEvents TabChannels As System.Windows.Forms.TabPage
     Friend WithEvents tbButtonUpdate As System.Windows.Forms.ToolBarButton
     Friend WithEvents tbSeparator1 As System.Windows.Forms.ToolBarButton
@@ -153,6 +167,18 @@ Partial Public Class frmMaine
     Private CurrentForm As Form 'Parent form of code module being clicked
 
     Private m_SnapshotMode As Boolean = False 'disable all remote device connections and IO if True
+
+    ''' <summary>
+    ''' True while a snapshot is loaded: no remote device connection or IO is made.
+    ''' </summary>
+    Public Property SnapshotMode() As Boolean
+        Get
+            Return m_SnapshotMode
+        End Get
+        Set(ByVal Value As Boolean)
+            m_SnapshotMode = Value
+        End Set
+    End Property
 
     'Temp table for HW Tree and ListView
     Private tempHT As Hashtable

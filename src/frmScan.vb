@@ -144,7 +144,7 @@ Public Class frmScan
                 End If
             Else
                 ' Remove all unknown boxes that were not UPNP detected on the previous scan
-                Result = dbAccess.DeleteAllBoxesByState(ScanStateValues.UPNPUnknown)
+                Result = dbAccess.DeleteAllBoxesByState(ScanStates.StateUnknown)
                 If Result = False Then
                     HadError = True
                 End If
@@ -664,11 +664,11 @@ Public Class frmScan
                 If GetFileResult = True Then
                     ' The states advance in order, GotFiles then FilesAnalyzed. A failure at any
                     ' step leaves the box at the last state reached and returns False.
-                    If dbAccess.SetBoxScanState(MacNum, ScanStateValues.GotFiles) = True Then
+                    If dbAccess.SetBoxScanState(MacNum, ScanStates.StateGotFiles) = True Then
                         Result = ReadAllFiles(MacNum, CurrBox.FilePath, _
                             CurrBox.DevType, True, True, HasChanged)
                         If Result = True Then
-                            If dbAccess.SetBoxScanState(MacNum, ScanStateValues.FilesAnalyzed) = True Then
+                            If dbAccess.SetBoxScanState(MacNum, ScanStates.StateLoaded) = True Then
                                 Fin = True
                                 If HasChanged = True Then
                                     ' HasChanged signifies that the FIL/INF files are different,

@@ -68,17 +68,17 @@ Public Class frmSummary
                 MyDevType = Box.DevType
 
                 Select Case Box.ScanState
-                    Case ScanStateConst.ssNotFound
+                    Case ScanStates.StateUnknown
                         lblMsg.Text = "This device has not been detected.  Please scan to search for the device."
                         lblMsg.Visible = True
                         LinkConfigure.Visible = False
 
-                    Case ScanStateConst.ssMACOnly
+                    Case ScanStates.StateVersOK
                         lblMsg.Text = "This device was detected but its data was not retreived.  Please re-scan in order to obtain the data."
                         lblMsg.Visible = True
                         LinkConfigure.Visible = DEVINFO(MyDevType).AllowWebConfig
 
-                    Case ScanStateConst.ssOldVersion
+                    Case ScanStates.StateToolOld
                         ' Parts are joined as they are, with no padding, e.g. major 1 and minor 5
                         ' give "1.5".
                         strVersion = CStr(Box.ToolVersMajor) & "." & CStr(Box.ToolVersMinor)
@@ -88,7 +88,7 @@ Public Class frmSummary
                         lblMsg.Visible = True
                         LinkConfigure.Visible = DEVINFO(MyDevType).AllowWebConfig
 
-                    Case ScanStateConst.ssDataNotOK
+                    Case ScanStates.StateGotFiles
                         Dim bSnapshotMode As Boolean
                         bSnapshotMode = False
                         If (frmMaine.DefInstance.SnapshotMode) Then
@@ -120,17 +120,17 @@ Public Class frmSummary
                         End If
 
 
-                    Case ScanStateConst.ssNeedsScan
+                    Case ScanStates.StateRescan
                         lblMsg.Text = "This device requires a re-scan before it can be configured."
                         lblMsg.Visible = True
                         LinkConfigure.Visible = False
 
-                    Case ScanStateConst.ssIPConflict
+                    Case ScanStates.StateIPConflict
                         lblMsg.Text = "This device has an IP address that conflicts with other devices.  Please assign it a new address or disconnect the conflicting devices and re-scan the entire network."
                         lblMsg.Visible = True
                         LinkConfigure.Visible = False
 
-                    Case ScanStateConst.ssOldRev
+                    Case ScanStates.StateFirmOld
                         ' The required version comes from the device type's record, not from the
                         ' box, so the message names the type's minimum firmware.
                         boxReqVersMajor = dbAccess.GetDeviceTypeReqVersMajor(Box.DevType)

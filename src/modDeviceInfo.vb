@@ -54,6 +54,14 @@ Module modDeviceInfo
 
     Public Const MAX_BOX_NAME_LEN As Integer = 19
     Public Const MAX_HOST_NAME_LEN As Integer = 24
+    ''' <summary>
+    ''' Names given to devices by the tool are box names.
+    ''' </summary>
+    Public Const MAX_DEV_NAME_LEN As Integer = MAX_BOX_NAME_LEN
+    ''' <summary>
+    ''' False: this tool names boxes, so names take MAX_BOX_NAME_LEN rather than MAX_HOST_NAME_LEN.
+    ''' </summary>
+    Public Const CUE_MODE As Boolean = False
 
     Public Const MAX_CHANNELS As Integer = 4
 
