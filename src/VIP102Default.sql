@@ -1,0 +1,292 @@
+-- VIP102 Tool default database (schema version 7), SQLite form of VIP102Default.mdb.
+-- Built into the output folder by the vbproj (sqlite3 VIP102Default.mdb < VIP102Default.sql).
+-- Declared types follow the OleDb stand-in: BIT = Yes/No, TINYINT = Byte, SMALLINT = Integer,
+-- INT = Long, VARCHAR(n)/MEMO = Text/Memo (NOCASE, as Jet compares text).
+-- Column order matters: clsImportDB.ImportTableData copies rows by position.
+
+CREATE TABLE DBVERSION (
+  DBVersion INT NOT NULL,
+  DBTag VARCHAR(50) COLLATE NOCASE,
+  ToolVers VARCHAR(50) COLLATE NOCASE
+);
+
+CREATE TABLE DEVTYPES (
+  DevType SMALLINT NOT NULL PRIMARY KEY,
+  Description VARCHAR(50) COLLATE NOCASE,
+  ReqVersMajor SMALLINT,
+  ReqVersMinor SMALLINT
+);
+
+CREATE TABLE MODELINFO (
+  Model VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  DevType SMALLINT,
+  Channels SMALLINT,
+  Inputs SMALLINT,
+  Relays SMALLINT
+);
+
+CREATE TABLE NETOPTIONS (
+  NetworkPort INT NOT NULL PRIMARY KEY,
+  ControlAddress VARCHAR(50) COLLATE NOCASE,
+  TTL TINYINT,
+  MulticastScan BIT,
+  MaxThreads SMALLINT,
+  FTPMode SMALLINT
+);
+
+CREATE TABLE BOXES (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  IPAddress VARCHAR(50) COLLATE NOCASE,
+  BoxName VARCHAR(255) COLLATE NOCASE,
+  Model VARCHAR(50) COLLATE NOCASE,
+  DevType SMALLINT,
+  Channels SMALLINT,
+  Inputs SMALLINT,
+  Relays SMALLINT,
+  SoftwareMajor SMALLINT,
+  SoftwareMinor SMALLINT,
+  ToolVersMajor SMALLINT,
+  ToolVersMinor SMALLINT,
+  ScanState SMALLINT,
+  UpdateRequired BIT,
+  ResetRequired BIT,
+  LastUpdateName VARCHAR(255) COLLATE NOCASE,
+  LastUpdateTime VARCHAR(50) COLLATE NOCASE,
+  LogLevel SMALLINT,
+  DialCodeLength SMALLINT,
+  BoxTimeZone SMALLINT,
+  StartupRev VARCHAR(50) COLLATE NOCASE
+);
+
+CREATE TABLE NETWORK (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  OrigDHCP BIT,
+  FileDHCP BIT,
+  EditDHCP BIT,
+  FileIP VARCHAR(50) COLLATE NOCASE,
+  EditIP VARCHAR(50) COLLATE NOCASE,
+  NetMask VARCHAR(50) COLLATE NOCASE,
+  Gateway VARCHAR(50) COLLATE NOCASE,
+  SysLogD BIT,
+  SysLogDIP VARCHAR(50) COLLATE NOCASE,
+  V1CtlPort INT,
+  V1Mcast VARCHAR(50) COLLATE NOCASE,
+  V2CtlPort INT,
+  V2CtlMcast VARCHAR(50) COLLATE NOCASE,
+  V2AudioPort INT,
+  V2AudioMcast VARCHAR(50) COLLATE NOCASE
+);
+
+CREATE TABLE CHANNELS (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  Channel SMALLINT NOT NULL,
+  DialCode VARCHAR(50) COLLATE NOCASE,
+  AutoDestination VARCHAR(50) COLLATE NOCASE,
+  CIDName VARCHAR(50) COLLATE NOCASE,
+  CIDNumber VARCHAR(50) COLLATE NOCASE,
+  CodecType SMALLINT,
+  FwdBusy VARCHAR(50) COLLATE NOCASE,
+  FwdNoAnswer VARCHAR(50) COLLATE NOCASE,
+  NumRings SMALLINT,
+  VOX BIT,
+  RecVol SMALLINT,
+  XmtVol SMALLINT,
+  PRIMARY KEY (MacNum, Channel)
+);
+
+CREATE TABLE INPUTS (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  InputNum SMALLINT NOT NULL,
+  Channel SMALLINT,
+  Type SMALLINT,
+  Function SMALLINT,
+  PRIMARY KEY (MacNum, InputNum)
+);
+
+CREATE TABLE RELAYS (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  RelayNum SMALLINT NOT NULL,
+  Channel SMALLINT,
+  Type SMALLINT,
+  Function SMALLINT,
+  PRIMARY KEY (MacNum, RelayNum)
+);
+
+CREATE TABLE INPUTS848 (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  InputNum SMALLINT NOT NULL,
+  Description VARCHAR(255) COLLATE NOCASE,
+  Priority VARCHAR(50) COLLATE NOCASE,
+  SendState VARCHAR(50) COLLATE NOCASE,
+  GroupHandshake BIT,
+  DestCode VARCHAR(50) COLLATE NOCASE,
+  DestRelay SMALLINT,
+  DestGroup BIT,
+  PRIMARY KEY (MacNum, InputNum)
+);
+
+CREATE TABLE RELAYS848 (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  RelayNum SMALLINT NOT NULL,
+  Description VARCHAR(255) COLLATE NOCASE,
+  DefState VARCHAR(50) COLLATE NOCASE,
+  FollowCode VARCHAR(50) COLLATE NOCASE,
+  FollowRelay SMALLINT,
+  MonitorInterval INT,
+  PRIMARY KEY (MacNum, RelayNum)
+);
+
+CREATE TABLE GROUPS (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  GroupID VARCHAR(50) COLLATE NOCASE NOT NULL,
+  Priority SMALLINT,
+  GroupData VARCHAR(255) COLLATE NOCASE,
+  PRIMARY KEY (MacNum, GroupID)
+);
+
+CREATE TABLE CIDRINGING (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  FromMin VARCHAR(50) COLLATE NOCASE NOT NULL,
+  FromMax VARCHAR(50) COLLATE NOCASE NOT NULL,
+  Destination VARCHAR(50) COLLATE NOCASE,
+  PRIMARY KEY (MacNum, FromMin, FromMax)
+);
+
+CREATE TABLE CODETRANS (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  DialCode VARCHAR(50) COLLATE NOCASE NOT NULL,
+  Destination VARCHAR(50) COLLATE NOCASE,
+  PRIMARY KEY (MacNum, DialCode)
+);
+
+CREATE TABLE COMMENTS (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  Comments MEMO COLLATE NOCASE
+);
+
+CREATE TABLE IGNORELIST (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  BoxName VARCHAR(255) COLLATE NOCASE
+);
+
+CREATE TABLE STATICCACHE (
+  DialCode VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  IPAddress VARCHAR(50) COLLATE NOCASE,
+  Channel SMALLINT,
+  DevType SMALLINT
+);
+
+CREATE TABLE STATICENTRY (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  DialCode VARCHAR(50) COLLATE NOCASE NOT NULL,
+  IPAddress VARCHAR(50) COLLATE NOCASE,
+  Channel SMALLINT,
+  DevType SMALLINT
+);
+
+CREATE TABLE RELAYGROUP (
+  DialCode VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  GroupName VARCHAR(255) COLLATE NOCASE
+);
+
+CREATE TABLE RELAYGROUPENTRY (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  DialCode VARCHAR(50) COLLATE NOCASE NOT NULL,
+  GroupName VARCHAR(255) COLLATE NOCASE
+);
+
+CREATE TABLE RELAYGROUPMEMS (
+  DialCode VARCHAR(50) COLLATE NOCASE NOT NULL,
+  DestCode VARCHAR(50) COLLATE NOCASE NOT NULL,
+  DestRelay SMALLINT NOT NULL,
+  PRIMARY KEY (DialCode, DestCode, DestRelay)
+);
+
+CREATE TABLE SUBNETS (
+  Subnet VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  Description VARCHAR(255) COLLATE NOCASE,
+  SeqNum VARCHAR(50) COLLATE NOCASE,
+  NetMask VARCHAR(50) COLLATE NOCASE,
+  Gateway VARCHAR(50) COLLATE NOCASE
+);
+
+CREATE TABLE IPPOOL (
+  IPAddress VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  SeqNum VARCHAR(50) COLLATE NOCASE
+);
+
+CREATE TABLE ADDRESSBOOK (
+  IDNum INT NOT NULL PRIMARY KEY,
+  Description VARCHAR(255) COLLATE NOCASE,
+  Host VARCHAR(255) COLLATE NOCASE,
+  RemotePath VARCHAR(255) COLLATE NOCASE,
+  UserName VARCHAR(255) COLLATE NOCASE,
+  IsDefault BIT
+);
+
+CREATE TABLE ADVNETWORK (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  MultiCtlMethod VARCHAR(50) COLLATE NOCASE,
+  MulticastArps BIT,
+  SubnetArps BIT
+);
+
+CREATE TABLE SYSLOG (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL PRIMARY KEY,
+  TerminalCtl BIT,
+  UnicastCtl BIT,
+  MulticastCtl BIT,
+  UnicastIP VARCHAR(50) COLLATE NOCASE,
+  MulticastIP VARCHAR(50) COLLATE NOCASE,
+  MulticastPort INT,
+  TTL SMALLINT
+);
+
+CREATE TABLE BROADSUBNETS (
+  MacNum VARCHAR(50) COLLATE NOCASE NOT NULL,
+  BroadAddr VARCHAR(50) COLLATE NOCASE NOT NULL,
+  SeqNum VARCHAR(50) COLLATE NOCASE
+);
+
+-- Stored queries. Each lists one row per distinct value set, in key order, as the sync and
+-- conflict code expects (it skips adjacent repeats).
+CREATE VIEW AllGroupsQuery AS
+  SELECT DISTINCT GroupID, Priority FROM GROUPS ORDER BY GroupID, Priority;
+
+CREATE VIEW AllCodeTransQuery AS
+  SELECT DISTINCT DialCode, Destination FROM CODETRANS ORDER BY DialCode, Destination;
+
+CREATE VIEW AllCIDRingingQuery AS
+  SELECT DISTINCT FromMin, FromMax, Destination FROM CIDRINGING ORDER BY FromMin, FromMax, Destination;
+
+-- The address each box uses: its static edit address, or the scanned one when it uses DHCP.
+CREATE VIEW AllIPSettings AS
+  SELECT B.MacNum AS MacNum,
+    CASE WHEN N.MacNum IS NULL OR N.EditDHCP <> 0 THEN B.IPAddress ELSE N.EditIP END AS IPAddr
+  FROM BOXES AS B LEFT JOIN NETWORK AS N ON B.MacNum = N.MacNum;
+
+-- Seed rows.
+INSERT INTO DBVERSION (DBVersion, DBTag, ToolVers) VALUES (7, 'VIP102TOOLDB', '');
+
+-- Networks form defaults, with the control address on this machine.
+INSERT INTO NETOPTIONS (NetworkPort, ControlAddress, TTL, MulticastScan, MaxThreads, FTPMode)
+  VALUES (4097, '127.0.0.1', 32, 1, 20, 0);
+
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (0, 'Paging', 0, 0);
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (1, 'Station', 0, 0);
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (2, 'Trunk', 0, 0);
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (3, 'One-Way Speaker', 0, 0);
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (4, 'Talkback Speaker', 0, 0);
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (5, 'Tie Line', 0, 0);
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (6, 'I/O Unit', 0, 0);
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (7, 'Feature Server', 0, 0);
+INSERT INTO DEVTYPES (DevType, Description, ReqVersMajor, ReqVersMinor) VALUES (8, 'Asterisk Server', 0, 0);
+
+-- One model per device type (server types stay hidden: SHOW_SERVER_DEVICES is False).
+INSERT INTO MODELINFO (Model, DevType, Channels, Inputs, Relays) VALUES ('VIP-PAGE', 0, 1, 1, 1);
+INSERT INTO MODELINFO (Model, DevType, Channels, Inputs, Relays) VALUES ('VIP-STATION', 1, 1, 0, 0);
+INSERT INTO MODELINFO (Model, DevType, Channels, Inputs, Relays) VALUES ('VIP-TRUNK', 2, 2, 0, 0);
+INSERT INTO MODELINFO (Model, DevType, Channels, Inputs, Relays) VALUES ('VIP-OWSPKR', 3, 1, 0, 0);
+INSERT INTO MODELINFO (Model, DevType, Channels, Inputs, Relays) VALUES ('VIP-TBSPKR', 4, 1, 1, 0);
+INSERT INTO MODELINFO (Model, DevType, Channels, Inputs, Relays) VALUES ('VIP-TIELINE', 5, 2, 0, 0);
+INSERT INTO MODELINFO (Model, DevType, Channels, Inputs, Relays) VALUES ('VIP-IO848', 6, 1, 8, 8);
