@@ -1,3 +1,6 @@
+' The tests share the program's globals (dbAccess, SYSTEM_DB, ErrorLog) and the one device stand-in.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The start path: the assembly gives the title, copyright and version that Main needs.
 ''' </summary>
