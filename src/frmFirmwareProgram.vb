@@ -385,8 +385,8 @@ Partial Public Class frmFirmwareProgram
             ProgProcessed = False
             ResetSent = False
 
-            'Make sure we parse the filename correctly
-            temp = InStrRev(m_Filename, "\")
+            'The remote name is the file name after the last "\" or "/"
+            temp = Math.Max(InStrRev(m_Filename, "\"), InStrRev(m_Filename, "/"))
             If (temp > 0) Then
                 Fname = Mid(m_Filename, temp + 1)
                 If (Len(Fname) > 0) Then
