@@ -15,7 +15,7 @@ Public Class DatabaseTests
     ''' <summary>
     ''' The file the program's build step writes beside VIP102Tool.exe.
     ''' </summary>
-    Private Shared Function DefaultDB() As String
+    Friend Shared Function DefaultDB() As String
         Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, _
             "..", "..", "..", "..", "src", "bin", "Debug", "net48", "VIP102Default.mdb"))
     End Function
