@@ -1,4 +1,4 @@
-Partial Class frmIPConflicts
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class frmIPConflicts
     Inherits System.Windows.Forms.Form
 
     'Form-Überschreibungen bereinigen den Komponentenliste.

@@ -1,4 +1,4 @@
-Partial Class frmLegend
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class frmLegend
     Inherits System.Windows.Forms.Form
 
     'Form-Überschreibungen bereinigen den Komponentenliste.

@@ -103,6 +103,62 @@ Public Class frmLoadSnapshot
             ErrorLog.WriteException(ex)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' LoadSnapshot replaces SYSTEM_DB, so the program's own connection is closed during the load
+    ''' and opened again afterwards, whatever the result.
+    ''' </summary>
+    Private Sub cmdLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim sFile As String
+        Dim Msg As String
+        Dim ErrorMsg As String = ""
+        Dim SnapToolVers As String = ""
+        Dim Loaded As Boolean
+        Try
+            If m_Loading Then Exit Sub
+            sFile = Trim(txtFile.Text)
+            If sFile.Length = 0 Then
+                Msg = "A snapshot file must be selected."
+            ElseIf Not System.IO.File.Exists(sFile) Then
+                Msg = "The selected file does not exist.  Please select a different file."
+            ElseIf sFile = DEFAULT_DB Or sFile = SYSTEM_DB Then
+                Msg = "The selected file is used by the tool and cannot be loaded.  Please select a different file."
+            Else
+                Msg = ""
+            End If
+            If Msg.Length > 0 Then
+                MsgBox(Msg, MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Invalid File")
+                txtFile.Focus()
+                Exit Sub
+            End If
+
+            SetLoadingState()
+            m_ImportDB = New clsImportDB
+            AddHandler m_ImportDB.LoadSnapshotProgress, AddressOf UpdateLoadStatus
+            dbAccess.Disconnect()
+            Try
+                Loaded = m_ImportDB.LoadSnapshot(sFile, SYSTEM_DB, DEFAULT_DB, CURR_DB_VERSION, DB_PASSWD, _
+                    chkDeviceData.Checked, chkSubnets.Checked, chkNetSettings.Checked, _
+                    chkAddressBook.Checked, chkIgnoreList.Checked, ErrorMsg, SnapToolVers)
+            Finally
+                dbAccess.Connect()
+            End Try
+
+            If Loaded Then
+                frmMaine.DefInstance.EnterSnapshotMode(sFile, SnapToolVers, True)
+                SetNotLoadingState()
+                Me.Close()
+            Else
+                SetNotLoadingState()
+                If ErrorMsg.Length = 0 Then ErrorMsg = "The snapshot file could not be loaded at this time."
+                MsgBox(ErrorMsg, MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Load Snapshot")
+            End If
+        Catch ex As Exception
+            ErrorLog.WriteException(ex)
+        Finally
+            SetNotLoadingState()
+        End Try
+    End Sub
 #End Region
 
 #Region "Form Functions"

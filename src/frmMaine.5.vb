@@ -399,10 +399,10 @@ DoReset:
             Me.mnuSnapshotMode.Text = "Exit Snapshot &Mode"
             Me.mnuAddSampleDevices.Enabled = True
             If Len(FileName) > 0 Then
-                ' Takes the text after the last backslash. For example, "C:\snaps\a.vsn" gives
-                ' position 9 and the name "a.vsn". A path ending in a backslash gives no name, and
+                ' Takes the text after the last "\" or "/". For example, "C:\snaps\a.vsn" gives
+                ' position 9 and the name "a.vsn". A path ending in a separator gives no name, and
                 ' the title shows "Snapshot Mode".
-                strPos = CType(InStrRev(FileName, "\"), String)
+                strPos = CType(Math.Max(InStrRev(FileName, "\"), InStrRev(FileName, "/")), String)
                 If CType(strPos, Double) > 0 And CType(strPos, Double) < Len(FileName) Then
                     strFN = Mid$(FileName, CType(strPos, Integer) + 1)
                 End If
@@ -761,16 +761,16 @@ DoReset:
                 SubnetKey = CStr(SubnetNode.Tag)
                 NetKey = CStr(NetNode.Tag)
 
-                Me.treeHW.Nodes.Remove(BoxNode)
+                BoxNode.Remove()
                 htForTree.Remove(Key)
 
                 If SubnetNode.GetNodeCount(True) = 0 Then
 
-                    Me.treeHW.Nodes.Remove(SubnetNode)
+                    SubnetNode.Remove()
                     htForTree.Remove(SubnetKey)
 
                     If NetNode.GetNodeCount(True) = 0 Then
-                        Me.treeHW.Nodes.Remove(NetNode)
+                        NetNode.Remove()
                         htForTree.Remove(NetKey)
                     End If
                 End If

@@ -731,7 +731,7 @@ Partial Public Class frmMaine
                             ' last build.
                             If strDevTypeKey <> nodTempLast.Tag Then
                                 'Device type or subnet changed - move the node to new device type, subnet
-                                treeHW.Nodes.Remove(nodBox)
+                                nodBox.Remove()
                                 nodDev.Nodes.Add(nodBox)
 
                                 'Remove any higher-level empty nodes
@@ -739,7 +739,7 @@ Partial Public Class frmMaine
                                     'Last parent is empty. Remove it
                                     nodTempDel = nodTempLast.Parent
                                     Dim strDel As String = CStr(nodTempLast.Tag)
-                                    treeHW.Nodes.Remove(nodTempLast)
+                                    nodTempLast.Remove()
                                     ' Each removed node's key is also dropped from htForTree, so
                                     ' DoesNodeExist stays accurate.
                                     htForTree.Remove(strDel)
@@ -747,7 +747,7 @@ Partial Public Class frmMaine
                                     If nodTempDel.GetNodeCount(True) = 0 Then
                                         'Next empty node found - remove it
                                         strDel = CStr(nodTempDel.Tag)
-                                        treeHW.Nodes.Remove(nodTempDel)
+                                        nodTempDel.Remove()
                                         htForTree.Remove(strDel)
                                     End If
                                 End If
