@@ -3,7 +3,7 @@
 ' socket it opens is bound to a 127.0.0.x address and it only ever answers local senders.
 ' Each box is a folder boxes/<name>/ (box.ini plus mnt/); at start the folder is copied to the
 ' runtime folder <run>/<name>/ (with mnt/ and tmp/) so the repository is never written to.
-'   mono VIP102Device.exe [--boxes DIR] [--run DIR] [--port 4097] [--reboot-seconds 5]
+'   mono VIP102Device.exe [--boxes DIR] [--run DIR] [--port 4097] [--reboot-seconds 5] [--factory-ip 127.0.0.x]
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -19,6 +19,11 @@ Module modMain
     Public Const DeviceUser As String = "root"
 
     Public RebootSeconds As Integer = 5
+    ''' <summary>
+    ''' With --factory-ip, every box answers scans with this shared loopback address, as boxes
+    ''' fresh from the factory do, until Assign IP has given it one; then with its own address.
+    ''' </summary>
+    Public FactoryIP As String = ""
     Public Boxes As New List(Of clsBox)
     Public MonitorDir As String
 
@@ -39,11 +44,16 @@ Module modMain
                     Case "--run" : RunDir = Args(i + 1)
                     Case "--port" : Port = CInt(Args(i + 1))
                     Case "--reboot-seconds" : RebootSeconds = CInt(Args(i + 1))
+                    Case "--factory-ip" : FactoryIP = IPAddress.Parse(Args(i + 1)).ToString()
                     Case Else
-                        Console.Error.WriteLine("usage: mono VIP102Device.exe [--boxes DIR] [--run DIR] [--port 4097] [--reboot-seconds 5]")
+                        Console.Error.WriteLine("usage: mono VIP102Device.exe [--boxes DIR] [--run DIR] [--port 4097] [--reboot-seconds 5] [--factory-ip 127.0.0.x]")
                         Return 2
                 End Select
             Next
+            If FactoryIP <> "" AndAlso Not IPAddress.IsLoopback(IPAddress.Parse(FactoryIP)) Then
+                Console.Error.WriteLine("--factory-ip must be a loopback address")
+                Return 2
+            End If
             BoxesDir = Path.GetFullPath(BoxesDir)
             RunDir = Path.GetFullPath(RunDir)
 
@@ -120,7 +130,9 @@ Module modMain
                     If Box.Rebooting Then Continue For
                     If Parts(0) = "VIP102SCAN" AndAlso Parts.Length >= 3 Then
                         If Parts(2) = "" OrElse Box.SameMac(Parts(2)) Then
-                            Box.SendUdp("VIP102HERE|" & Parts(1) & "|" & Box.Mac & "|" & Box.IP & "|" & Box.DevType & "|" & _
+                            Dim ReplyIP As String = Box.IP
+                            If FactoryIP <> "" AndAlso Not File.Exists(Path.Combine(Box.RunDir, "ipset.txt")) Then ReplyIP = FactoryIP
+                            Box.SendUdp("VIP102HERE|" & Parts(1) & "|" & Box.Mac & "|" & ReplyIP & "|" & Box.DevType & "|" & _
                                         Box.Firmware & "|" & Box.ToolVersion & "|" & Box.StartupRev & "|" & Box.Model, From)
                         End If
                     ElseIf Parts(0) = "VIP102SETIP" AndAlso Parts.Length >= 5 AndAlso Box.SameMac(Parts(1)) Then
