@@ -18,8 +18,7 @@ Public Class DeviceTests
         WhoAmIVersMajor = 7
         WhoAmIVersMinor = 0
         SYSTEM_DB = Path.GetTempFileName()
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, _
-            "..", "..", "..", "..", "src", "bin", "Debug", "net48", "VIP102Default.mdb"), SYSTEM_DB, True)
+        File.Copy(DatabaseTests.DefaultDB(), SYSTEM_DB, True)
         dbAccess = New clsDataAccess(BuildConnectString(SYSTEM_DB, "<DB_PASSWORD>"))
         Assert.True(dbAccess.Connect())
     End Sub

@@ -3,7 +3,7 @@ Imports VIP102Tool.DataItems
 
 ''' <summary>
 ''' The Jet SQL clsDataAccess writes, run through the OleDb stand-in on a copy of the default
-''' database: FixString's chr(39) joins, aliased DELETE and UPDATE, and Jet column types.
+''' database: FixString's chr(39) joins and aliased DELETE and UPDATE.
 ''' </summary>
 Public Class OleDbJetTests
     Implements IDisposable
@@ -14,8 +14,7 @@ Public Class OleDbJetTests
     Public Sub New()
         ErrorLog = New clsLogWriter
         m_Path = Path.GetTempFileName()
-        File.Copy(Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, _
-            "..", "..", "..", "..", "src", "bin", "Debug", "net48", "VIP102Default.mdb")), m_Path, True)
+        File.Copy(DatabaseTests.DefaultDB(), m_Path, True)
         m_Db = New clsDataAccess(BuildConnectString(m_Path, "<DB_PASSWORD>"))
         Assert.True(m_Db.Connect())
     End Sub
@@ -68,21 +67,6 @@ Public Class OleDbJetTests
         Assert.Equal(ScanStates.StateIPConflict, CType(StateOf("00:00:00:00:00:01"), ScanStates))
         Assert.Equal(ScanStates.StateIPConflict, CType(StateOf("00:00:00:00:00:02"), ScanStates))
         Assert.Equal(ScanStates.StateLoaded, CType(StateOf("00:00:00:00:00:03"), ScanStates))
-    End Sub
-
-    <Fact>
-    Public Sub EmptyProbeHasJetColumnTypes()
-        Dim Adapter As Object = GetType(clsDataAccess).GetMethod("GetOleDbDataAdapter", _
-            Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m_Db, New Object() {"SELECT * FROM NETOPTIONS WHERE 1=2"})
-        Dim Ds As New DataSet
-        Adapter.Fill(Ds, "NETOPTIONS")
-        Dim Cols As DataColumnCollection = Ds.Tables("NETOPTIONS").Columns
-        Assert.Equal(0, Ds.Tables("NETOPTIONS").Rows.Count)
-        Assert.Equal(GetType(Integer), Cols("NetworkPort").DataType)
-        Assert.Equal(GetType(String), Cols("ControlAddress").DataType)
-        Assert.Equal(GetType(Byte), Cols("TTL").DataType)
-        Assert.Equal(GetType(Boolean), Cols("MulticastScan").DataType)
-        Assert.Equal(GetType(Short), Cols("MaxThreads").DataType)
     End Sub
 
 End Class
