@@ -340,33 +340,18 @@ Partial Public Class frmMaine
     End Sub 'mnuAllConflicts_Click
 
     Private Sub mnuDialCodeConflicts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDialCodeConflicts.Click
-        Dim blnFormClosed As Boolean
-        Dim CodeErrorList As ArrayList = Nothing
-        Try
-            'Save the current form data so we keep the current node state
-            Dim blnUpdatedChanges As Boolean = SaveCurrentFormData(blnFormClosed)
-            If Not (blnUpdatedChanges Or blnFormClosed) Then Return
-            Cursor = Cursors.WaitCursor
-            'Get the list of conflicts
-            dbAccess.GetAllCodeConflicts(CodeErrorList)
-            'Show the list of error codes
-            Dim showForm As New frmDialCodeError()
-            showForm.CodeErrorType = frmDialCodeError.CodeErrorTypes.AllConflicts
-            showForm.EnteredCode = ""
-            showForm.CodesToList = CodeErrorList
-            Cursor = Cursors.Default
-            showForm.ShowDialog()
-            showForm.Dispose()
-            showForm = Nothing
-        Catch ex As Exception
-            'Log the error
-            ErrorLog.WriteException(ex)
-        Finally
-            Cursor = Cursors.Default
-        End Try
+        ShowDialCodeErrors(frmDialCodeError.CodeErrorTypes.AllConflicts)
     End Sub 'mnuDialCodeConflicts_Click
 
     Private Sub mnuDialCodeLengthConflicts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDialCodeLengthConflicts.Click
+        ShowDialCodeErrors(frmDialCodeError.CodeErrorTypes.CodeLengths)
+    End Sub 'mnuDialCodeLengthConflicts_Click
+
+    ''' <summary>
+    ''' Lists the dial code conflicts (AllConflicts) or the codes that do not fit the current code
+    ''' length (CodeLengths) in frmDialCodeError, after the hosted form's data is saved.
+    ''' </summary>
+    Private Sub ShowDialCodeErrors(ByVal ErrorType As frmDialCodeError.CodeErrorTypes)
         Dim blnFormClosed As Boolean
         Dim CodeErrorList As ArrayList = Nothing
         Try
@@ -374,11 +359,16 @@ Partial Public Class frmMaine
             Dim blnUpdatedChanges As Boolean = SaveCurrentFormData(blnFormClosed)
             If Not (blnUpdatedChanges Or blnFormClosed) Then Return
             Cursor = Cursors.WaitCursor
-            'Get the list of Dial Codes that do not match the current length
-            dbAccess.CheckDialCodeLengths(CodeErrorList, CURRENT_CODE_LENGTH)
+            If ErrorType = frmDialCodeError.CodeErrorTypes.CodeLengths Then
+                'Get the list of Dial Codes that do not match the current length
+                dbAccess.CheckDialCodeLengths(CodeErrorList, CURRENT_CODE_LENGTH)
+            Else
+                'Get the list of conflicts
+                dbAccess.GetAllCodeConflicts(CodeErrorList)
+            End If
             'Show the list of error codes
             Dim showForm As New frmDialCodeError()
-            showForm.CodeErrorType = frmDialCodeError.CodeErrorTypes.CodeLengths
+            showForm.CodeErrorType = ErrorType
             showForm.EnteredCode = ""
             showForm.CodesToList = CodeErrorList
             Cursor = Cursors.Default
@@ -391,7 +381,7 @@ Partial Public Class frmMaine
         Finally
             Cursor = Cursors.Default
         End Try
-    End Sub 'mnuDialCodeLengthConflicts_Click
+    End Sub 'ShowDialCodeErrors
 
     Private Sub mnuIPConflicts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIPConflicts.Click
         Dim blnFormClosed As Boolean
