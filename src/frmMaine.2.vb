@@ -242,13 +242,28 @@ Partial Public Class frmMaine
     End Sub 'mnuAssignDialCodes_Click
 
     Private Sub mnuAssignIP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssignIP.Click
+        ShowAssignIP(False)
+    End Sub 'mnuAssignIP_Click
+
+    ''' <summary>
+    ''' Opens frmAssignIP for every device, or for the selected one only, after the hosted form's
+    ''' data is saved; the display is rebuilt when an assignment was tried.
+    ''' </summary>
+    Private Sub ShowAssignIP(ByVal SelectedOnly As Boolean)
         Dim blnFormClosed As Boolean
+        Dim strBoxNum As String = Nothing
+        Dim strBoxName As String = Nothing
         Try
             'Save the current form data so we keep the current node state
             Dim blnUpdatedChanges As Boolean = SaveCurrentFormData(blnFormClosed)
             If Not (blnUpdatedChanges Or blnFormClosed) Then Return
+            If SelectedOnly AndAlso Not GetSelectedBoxInfo(strBoxNum, strBoxName) Then Return
             Dim frmIP As New frmAssignIP
-            frmIP.SetAssignByAll()
+            If SelectedOnly Then
+                frmIP.SetAssignByMac(strBoxNum)
+            Else
+                frmIP.SetAssignByAll()
+            End If
             frmIP.ShowDialog()
             Dim blnTriedAssign As Boolean = frmIP.TriedAssign
             frmIP.Dispose()
@@ -259,7 +274,7 @@ Partial Public Class frmMaine
             'Log the error
             ErrorLog.WriteException(ex)
         End Try
-    End Sub 'mnuAssignIP_Click
+    End Sub 'ShowAssignIP
 
     Private Sub mnuAssignNames_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssignNames.Click
         Dim blnFormClosed As Boolean
@@ -433,26 +448,7 @@ Partial Public Class frmMaine
     ''' Assigns an address to the device the context menu was opened on.
     ''' </summary>
     Private Sub mnuBoxContextAssignIP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBoxContextAssignIP.Click
-        Dim blnFormClosed As Boolean
-        Dim strBoxNum As String = Nothing
-        Dim strBoxName As String = Nothing
-        Try
-            'Save the current form data so we keep the current node state
-            Dim blnUpdatedChanges As Boolean = SaveCurrentFormData(blnFormClosed)
-            If Not (blnUpdatedChanges Or blnFormClosed) Then Return
-            If Not GetSelectedBoxInfo(strBoxNum, strBoxName) Then Return
-            Dim frmIP As New frmAssignIP
-            frmIP.SetAssignByMac(strBoxNum)
-            frmIP.ShowDialog()
-            Dim blnTriedAssign As Boolean = frmIP.TriedAssign
-            frmIP.Dispose()
-            frmIP = Nothing
-            'Update the display due to the change in the device
-            If blnTriedAssign Then RefreshDisplay(False, True, True, True)
-        Catch ex As Exception
-            'Log the error
-            ErrorLog.WriteException(ex)
-        End Try
+        ShowAssignIP(True)
     End Sub 'mnuBoxContextAssignIP_Click
 
     ''' <summary>
