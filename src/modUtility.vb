@@ -304,7 +304,7 @@ Module modUtility
         End Try
     End Function
 
-    'fixes path (adds trailing backslash if needed)
+    'fixes path (adds the platform's trailing directory separator if needed: "\" on Windows, "/" on Linux)
     Public Function FixPath(ByVal ourPath As String) As String
         Try
             Dim Lpath As Integer, pData As String
@@ -314,10 +314,10 @@ Module modUtility
                 FixPath = ""
             Else
                 pData = Microsoft.VisualBasic.Right(ourPath, 1)
-                If pData = "\" Then
+                If pData = System.IO.Path.DirectorySeparatorChar Then
                     FixPath = ourPath
                 Else
-                    FixPath = ourPath & "\"
+                    FixPath = ourPath & System.IO.Path.DirectorySeparatorChar
                 End If
             End If
         Catch ex As Exception

@@ -63,6 +63,8 @@ Public Class MainWindowTests
             Assert.Equal("Invalid File;", CloseDialogs(AddressOf Frm.cmdLoad.PerformClick))
             Assert.False(frmMaine.DefInstance.SnapshotMode)
         End Using
+        ' SYSTEM_DB is spelled through FixPath as the file dialogs spell the same file.
+        Assert.Equal(Path.Combine(Path.GetDirectoryName(SYSTEM_DB), "VIP102Sys.mdb"), FixPath(Path.GetDirectoryName(SYSTEM_DB)) & "VIP102Sys.mdb")
     End Sub
 
     ''' <summary>

@@ -21,8 +21,10 @@ Public Class TelnetTests
     <Fact>
     Public Sub ResetBoxRestartsTheDevice()
         Dim Before As String = File.ReadAllText(Path.Combine(RunDir, "page1", "state.txt"))
+        File.WriteAllText(Path.Combine(RunDir, "page1", "mnt", "tooldata.ini"), "lastupdatename=local" & vbCrLf & "resetrequired=1" & vbCrLf)
         Assert.True(New clsTelnet().ResetBox("127.0.0.2"))
         Assert.NotEqual(Before, File.ReadAllText(Path.Combine(RunDir, "page1", "state.txt")))
+        Assert.Equal("lastupdatename=local" & vbCrLf & "resetrequired=0" & vbCrLf, File.ReadAllText(Path.Combine(RunDir, "page1", "mnt", "tooldata.ini")))
     End Sub
 
     <Fact>

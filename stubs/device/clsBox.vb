@@ -77,12 +77,15 @@ Public Class clsBox
     End Property
 
     ''' <summary>
-    ''' Goes offline for RebootSeconds; when it is back, state.txt shows one more reset.
+    ''' Goes offline for RebootSeconds; when it is back, running its new settings, mnt/tooldata.ini
+    ''' reads resetrequired=0 and state.txt shows one more reset.
     ''' </summary>
     Public Sub Reboot()
         RebootUntil = DateTime.Now.AddSeconds(RebootSeconds)
         Dim T As New Thread(Sub()
                                 Thread.Sleep(RebootSeconds * 1000)
+                                Dim ToolData As String = Path.Combine(RunDir, "mnt", "tooldata.ini")
+                                If File.Exists(ToolData) Then File.WriteAllText(ToolData, File.ReadAllText(ToolData).Replace("resetrequired=1", "resetrequired=0"))
                                 ResetCount += 1
                                 WriteState()
                                 Console.WriteLine(IP & " back after reboot " & ResetCount)
