@@ -526,6 +526,7 @@ Partial Public Class clsDataAccess : Implements IDisposable
 
         Catch ex As Exception
             Call ErrorLog.WriteException(ex)
+            If dbReader IsNot Nothing Then dbReader.Close()
             GetDBVersion = False
         End Try
     End Function
