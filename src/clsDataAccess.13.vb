@@ -75,9 +75,9 @@ Partial Public Class clsDataAccess
 
     ''' <summary>
     ''' Rows are scanned by SeqNum descending and the first match wins, so the highest SeqNum
-    ''' decides when entries overlap. InStr returns the match position, and any nonzero position
-    ''' counts as a match. With no match, SubnetMask and Gateway are left unchanged and False is
-    ''' returned.
+    ''' decides when entries overlap. InStr returns the match position, and only a match at
+    ''' position 1 (the start of the address) counts. With no match, SubnetMask and Gateway are
+    ''' left unchanged and False is returned.
     ''' </summary>
     Public Function GetSubnetSettingsForIP(ByVal IPAddr As String, ByRef SubnetMask As String, ByRef Gateway As String) As Boolean
         Dim x, NumFound As Integer
@@ -102,7 +102,7 @@ Partial Public Class clsDataAccess
                     drCurrent = dsMain.Tables(TableName).Rows(x)
                     SubnetAddr = CStr(drCurrent("Subnet"))
                     SubnetData = GetSubnetData(SubnetAddr)
-                    If InStr(1, IPAddr, SubnetData) Then
+                    If InStr(1, IPAddr, SubnetData) = 1 Then
                         SubnetMask = CStr(drCurrent("NetMask"))
                         Gateway = CStr(drCurrent("Gateway"))
                         OK = True

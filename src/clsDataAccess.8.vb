@@ -515,9 +515,9 @@ Partial Public Class clsDataAccess
                         'Else ignore this ipaddress --> it has no valid subnet mask in the subnet table
                         For SubnetNum = 0 To NumSubnets - 1
                             ' InStr returns the 1-based position of the GetSubnetData text
-                            ' anywhere in the address, or 0. Any nonzero position counts as a
-                            ' match.
-                            If InStr(1, IPAddress, SubnetMask(SubnetNum)) Then
+                            ' anywhere in the address, or 0. Only a match at position 1 (the
+                            ' start of the address) counts.
+                            If InStr(1, IPAddress, SubnetMask(SubnetNum)) = 1 Then
                                 ValidSubnet = SubnetNum
                                 Exit For
                             End If

@@ -610,7 +610,7 @@ Partial Public Class frmMaine
                         If intNumSubnets > 0 Then
                             Dim intSubnetRow As Integer
                             For intSubnetRow = 0 To (intNumSubnets - 1)
-                                If InStr(1, strIP, arrSubnetData(intSubnetRow).SubnetData) Then
+                                If InStr(1, strIP, arrSubnetData(intSubnetRow).SubnetData) = 1 Then
                                     intSubnet = intSubnetRow
                                     Exit For
                                 End If
