@@ -412,6 +412,7 @@ Partial Public Class clsDataAccess
                         ' -- Update OrigDHCP to ensure it doesn't change again.
                         strSQL = "UPDATE NETWORK SET OrigDHCP=False" & _
                            " WHERE (MacNum='" & fixedMacNum & "')"
+                        dbCmd.Dispose()
                         dbCmd = New OleDbCommand(strSQL, dbConn)
                         rowsAff = dbCmd.ExecuteNonQuery()
                     End If
@@ -429,6 +430,8 @@ Partial Public Class clsDataAccess
             ErrorLog.WriteException(ex)
             ' MustRescan may already be True when an exception gets here.
             Return False
+        Finally
+            If dbCmd IsNot Nothing Then dbCmd.Dispose()
         End Try
 
     End Function
