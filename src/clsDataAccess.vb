@@ -416,7 +416,7 @@ Partial Public Class clsDataAccess
         "([IDNum], [Description], [Host], [RemotePath], [UserName], [IsDefault]) " & _
         "VALUES (" & AddrRec.IDNum & _
         ", ?, ?, ?, ?, " & AddrRec.IsDefault & ")"
-      OleDbCmd = New OleDb.OleDbCommand(SQLStr, dbConn)
+      OleDbCmd = GetOleDbCommand(SQLStr)
       ' OleDb parameters are positional; the AddWithValue order must match the "?" order. A
       ' Nothing string is saved as "".
       OleDbCmd.Parameters.AddWithValue("?", If(AddrRec.Description, ""))
@@ -455,7 +455,7 @@ Partial Public Class clsDataAccess
       SQLStr = "SELECT COUNT(*) FROM ADDRESSBOOK " & _
         "WHERE (Description=?) " & _
         "AND (IDNum <> " & CurrentID & ")"
-      OleDbCmd = New OleDb.OleDbCommand(SQLStr, dbConn)
+      OleDbCmd = GetOleDbCommand(SQLStr)
       OleDbCmd.Parameters.AddWithValue("?", If(Description, ""))
       MatchCount = CInt(OleDbCmd.ExecuteScalar())
       If MatchCount > 0 Then IsUsed = True
@@ -481,7 +481,7 @@ Partial Public Class clsDataAccess
       Dim SQLStr As String
 
       SQLStr = "DELETE * FROM ADDRESSBOOK WHERE IDNum=" & IDNum
-      OleDbCmd = New OleDb.OleDbCommand(SQLStr, dbConn)
+      OleDbCmd = GetOleDbCommand(SQLStr)
       CmdRecsAffected = OleDbCmd.ExecuteNonQuery()
       OleDbCmd.Dispose()
       OleDbCmd = Nothing
@@ -606,7 +606,7 @@ Partial Public Class clsDataAccess
       ' MAX over an empty table yields DBNull, which gives 0. An error also gives 0, so 0 alone
       ' does not mean the table is empty.
       strSQL = "SELECT MAX(IDNum) FROM ADDRESSBOOK"
-      OleDbCmd = New OleDb.OleDbCommand(strSQL, dbConn)
+      OleDbCmd = GetOleDbCommand(strSQL)
       result = OleDbCmd.ExecuteScalar()
       If Not result Is Nothing Then
         If Not IsDBNull(result) Then
@@ -634,7 +634,7 @@ Partial Public Class clsDataAccess
       Success = False
       'First, turn off IsDefault flag for all entries in address book
       SQLStr = "UPDATE ADDRESSBOOK SET IsDefault=False"
-      OleDbCmd = New OleDb.OleDbCommand(SQLStr, dbConn)
+      OleDbCmd = GetOleDbCommand(SQLStr)
       CmdRecsAffected = OleDbCmd.ExecuteNonQuery()
       OleDbCmd.Dispose()
       OleDbCmd = Nothing
@@ -643,7 +643,7 @@ Partial Public Class clsDataAccess
         Success = True
       Else
         SQLStr = "UPDATE ADDRESSBOOK SET IsDefault=True WHERE IDNum=" & IDNum
-        OleDbCmd = New OleDb.OleDbCommand(SQLStr, dbConn)
+        OleDbCmd = GetOleDbCommand(SQLStr)
         CmdRecsAffected = OleDbCmd.ExecuteNonQuery()
         ' If no row has IDNum, every flag stays cleared and False is returned.
         If CmdRecsAffected = 1 Then Success = True
@@ -670,7 +670,7 @@ Partial Public Class clsDataAccess
       SQLStr = "UPDATE ADDRESSBOOK SET " & _
         "Description=?, Host=?, RemotePath=?, UserName=?" & _
         " WHERE IDNum=" & AddrRec.IDNum
-      OleDbCmd = New OleDb.OleDbCommand(SQLStr, dbConn)
+      OleDbCmd = GetOleDbCommand(SQLStr)
       OleDbCmd.Parameters.AddWithValue("?", If(AddrRec.Description, ""))
       OleDbCmd.Parameters.AddWithValue("?", If(AddrRec.Host, ""))
       OleDbCmd.Parameters.AddWithValue("?", If(AddrRec.RemotePath, ""))
@@ -701,7 +701,7 @@ Partial Public Class clsDataAccess
         "([MacNum], [MultiCtlMethod], [MulticastArps], [SubnetArps]) " & _
         "VALUES (?, ?, " & NetRec.MulticastArps & _
         ", " & NetRec.SubnetArps & ")"
-      OleDbCmd = New OleDb.OleDbCommand(SQLStr, dbConn)
+      OleDbCmd = GetOleDbCommand(SQLStr)
       OleDbCmd.Parameters.AddWithValue("?", If(NetRec.MacNum, ""))
       OleDbCmd.Parameters.AddWithValue("?", If(NetRec.MultiCtlMethod, ""))
       CmdRecsAffected = OleDbCmd.ExecuteNonQuery()
