@@ -177,16 +177,25 @@ Public Class ListViewItemComparer
         Dim tempResult As Integer = -1
         If m_numericCol Then
             ' Val reads only the leading number, so "12ab" sorts as 12 and "abc" as 0.
-            tempResult = Decimal.Compare(CDec(Val(DirectCast(x, ListViewItem).SubItems(m_col).Text)), CDec(Val(DirectCast(y, ListViewItem).SubItems(m_col).Text)))
+            tempResult = Decimal.Compare(CDec(Val(GetSubItemText(x))), CDec(Val(GetSubItemText(y))))
         Else
             ' Case-sensitive comparison under the current culture.
-            tempResult = String.Compare(DirectCast(x, ListViewItem).SubItems(m_col).Text, DirectCast(y, ListViewItem).SubItems(m_col).Text)
+            tempResult = String.Compare(GetSubItemText(x), GetSubItemText(y))
         End If
         If m_order = SortOrder.Descending Then
             tempResult *= -1
         End If
         result = tempResult
         Return result
+    End Function
+
+    ' A row with fewer sub-items than the sort column sorts as an empty cell.
+    Private Function GetSubItemText(ByVal item As Object) As String
+        Dim lvi As ListViewItem = DirectCast(item, ListViewItem)
+        If m_col < lvi.SubItems.Count Then
+            Return lvi.SubItems(m_col).Text
+        End If
+        Return String.Empty
     End Function
 End Class
 
