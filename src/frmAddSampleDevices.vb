@@ -38,6 +38,7 @@ Public Class frmAddSampleDevices
     Private Delegate Function AddAllDevicesDelegate(ByVal IPRecs() As VIP102Tool.DataItems.dbIPPool, ByVal NumAvailIP As Integer, ByVal NetMask As String, ByVal Gateway As String) As Boolean
     Private Delegate Sub SetEnvAddStopDelegate()
     Private Delegate Sub UpdateMsgTextDelegate(ByVal MsgText As String, ByVal MsgColor As Color)
+    Private Delegate Sub IncrementTotalAddedDelegate(ByVal dbRow As DataRow)
 
 #End Region
 
@@ -453,7 +454,7 @@ Public Class frmAddSampleDevices
 
                                         If Me.AddSingleDevice(BoxRec, NetMask, Gateway, DefFilePath) Then
                                             ' Increment the total added.
-                                            dbRow.Item("TotalAdded") += 1
+                                            Me.IncrementTotalAdded(dbRow)
                                             DeviceAdded = True
                                         Else
                                             HasError = True
@@ -1064,6 +1065,17 @@ Public Class frmAddSampleDevices
         Catch ex As Exception
             ErrorLog.WriteException(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds one to the row's TotalAdded on the UI thread, since the grid is bound to the table.
+    ''' </summary>
+    Private Sub IncrementTotalAdded(ByVal dbRow As DataRow)
+        If Me.InvokeRequired Then
+            Me.Invoke(New IncrementTotalAddedDelegate(AddressOf IncrementTotalAdded), New Object() {dbRow})
+        Else
+            dbRow.Item("TotalAdded") += 1
+        End If
     End Sub
 
     Private Sub UpdateMsgText(ByVal MsgText As String, ByVal MsgColor As Color)
