@@ -23,7 +23,10 @@ Public Class frmAdvNetwork
             ' record cannot be read.
             cboMultiCtl.SelectedIndex = 0
 
-            LoadData()
+            If Not LoadData() Then
+                MsgBox("The Advanced Network Settings could not be loaded at this time.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Data Error")
+                cmdOK.Enabled = False
+            End If
 
         Catch ex As Exception
             ErrorLog.WriteException(ex)
