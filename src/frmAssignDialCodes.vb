@@ -47,11 +47,11 @@ Public Class frmAssignDialCodes
                 chkCIDNumber.Visible = False
                 chkCIDName.Top = txtDialCode.Top
             End If
-            FillChannelList()
         Catch ex As Exception
             ErrorLog.WriteException(ex)
         Finally
             SetEnvironmentNormal()
+            FillChannelList()
         End Try
     End Sub
 
