@@ -254,7 +254,9 @@ Public Class frmAssignIP
                         NeedsReset = True
                     End If
 
-                    SetDeviceResult(DataItemArr(idx), True)
+                    If Not SetDeviceResult(DataItemArr(idx), True) Then
+                        HaveAddrs = False
+                    End If
                 Next 'idx
 
                 'Boxes that had the same IP address will be flagged as having a fault
@@ -270,8 +272,8 @@ Public Class frmAssignIP
                     milliseconds(20000)
                 End If
 
-                ' HaveAddrs comes from SetDeviceIPData and is the only test for the "all assigned"
-                ' message.
+                ' HaveAddrs comes from SetDeviceIPData, is cleared when a database update fails, and
+                ' is the only test for the "all assigned" message.
                 If HaveAddrs Then
                     UpdateMsgText("IP Addresses have been asssigned to all selected devices.", Me.SuccessColor)
                 Else
