@@ -10,6 +10,7 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports System.Drawing
 Imports VIP102Tool.DataItems
+Imports System.Collections.Generic
 
 #End Region
 
@@ -66,6 +67,13 @@ Public Class frmCopySettings
     Private ListSorter As clsListViewSorter
 
     Private copyDeleg As CopyDelegate
+
+    ''' <summary>
+    ''' Checked settings and destination rows, captured on the UI thread before the copy starts.
+    ''' </summary>
+    Private m_FromItems As New List(Of clsItemForList)
+    Private m_DestItems As New List(Of ListViewItem)
+    Private m_DestMacs As New Dictionary(Of ListViewItem, String)
 
     'NOTE:  Color crimson and color firebrick work well for non-emphasized
     'error colors.
@@ -246,6 +254,7 @@ Public Class frmCopySettings
                 If DoCopy Then
                     'Set the environment state to starting.
                     SetEnvironmentStart()
+                    CaptureSelections()
 
                     'NOTE:  This calls an asynchronous copy, which causes the
                     'actual copy to then occur in a different thread.  After this
@@ -534,10 +543,10 @@ Public Class frmCopySettings
             DevType = dbAccess.GetDeviceType(m_MacNum)
 
             'Get the stuff to copy.
-            If clbFrom.CheckedItems.Count > 0 Then
-                For i = 0 To clbFrom.CheckedItems.Count - 1
+            If m_FromItems.Count > 0 Then
+                For i = 0 To m_FromItems.Count - 1
 
-                    obj = CType(clbFrom.CheckedItems(i), clsItemForList)
+                    obj = m_FromItems(i)
                     CopyVal = obj.ItemVal
 
                     ' Values match the ItemVal given in SetFromValues; any other value is ignored.
@@ -620,7 +629,7 @@ Public Class frmCopySettings
             NoCopySuccess = Not SomeKindOfFailure
 
             'Okay, let's check each one to see if the user has selected it.
-            For Each li In lv1.CheckedItems
+            For Each li In m_DestItems
 
                 'Set some variables.
                 NeedsReload = False
@@ -628,7 +637,7 @@ Public Class frmCopySettings
                 ' to the current device.
                 TransInProgress = False
 
-                If li.Checked Then
+                If m_DestMacs.ContainsKey(li) Then
 
                     'It is selected for copy.
                     If m_StopPressed Then
@@ -648,7 +657,7 @@ Public Class frmCopySettings
                             System.Threading.Thread.Sleep(5)
 
                             'Get the info.
-                            MacNum = li.SubItems(MacCol).Text
+                            MacNum = m_DestMacs(li)
 
                             'Get the desired info and copy it over.
                             UpdateOK = False
@@ -800,6 +809,24 @@ Public Class frmCopySettings
 
         End Try
     End Function
+
+    Private Sub CaptureSelections()
+        'Purpose:  Captures the checked settings and destinations on the UI thread.
+
+        m_FromItems.Clear()
+        m_DestItems.Clear()
+        m_DestMacs.Clear()
+
+        For Each o As Object In clbFrom.CheckedItems
+            m_FromItems.Add(CType(o, clsItemForList))
+        Next
+
+        For Each item As ListViewItem In lv1.CheckedItems
+            m_DestItems.Add(item)
+            m_DestMacs(item) = item.SubItems(MacCol).Text
+        Next
+
+    End Sub
 
     Private Function FillDestListForNetwork() As Boolean
         'Purpose:  Fills the destination list for the network.
