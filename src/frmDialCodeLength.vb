@@ -98,7 +98,6 @@ Public Class frmDialCodeLength
 
                 If (nResult = MsgBoxResult.Yes) Then
                     Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-                    CURRENT_CODE_LENGTH = NewDialCodeLen
 
                     box_cond = New DataItems.BoxConditions
                     box_cond.UseScanState = True
@@ -112,6 +111,7 @@ Public Class frmDialCodeLength
                         Msg = "Dial code lengths could not be set for all devices."
                         MsgBox(Msg, MsgBoxStyle.Exclamation, "Data Error")
                     Else
+                        CURRENT_CODE_LENGTH = NewDialCodeLen
                         If (nBoxes > 0) Then
                             For i = 0 To nBoxes - 1
                                 ' Devices already at the new length are neither written nor
@@ -128,9 +128,8 @@ Public Class frmDialCodeLength
                                 End If
                             Next i
                         End If
+                        NoErrors = True
                     End If
-
-                    NoErrors = True
                 End If
             End If
 
