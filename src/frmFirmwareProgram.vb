@@ -332,10 +332,15 @@ Partial Public Class frmFirmwareProgram
     Private Sub ProgrammingComplete(ByVal ar As IAsyncResult)
         Dim Success As Boolean
 
+        If (Me.InvokeRequired) Then
+            Me.Invoke(New AsyncCallback(AddressOf ProgrammingComplete), New Object() {ar})
+            Return
+        End If
+
         Try
             Try
-                ' This runs on the thread that finished ProgramFirmware, not the UI thread. If
-                ' EndInvoke throws, Success stays False and the error message is shown.
+                ' This runs on the UI thread, passed over from the thread that finished
+                ' ProgramFirmware. If EndInvoke throws, Success stays False and the error message is shown.
                 Success = m_Deleg.EndInvoke(ar)
             Catch ex As Exception
                 Const PROC_NAME As String = MODULE_NAME & ".ProgramComplete.EndInvoke"
@@ -413,6 +418,9 @@ Partial Public Class frmFirmwareProgram
         Catch ex As Exception
             Const PROC_NAME As String = MODULE_NAME & ".ProgramDevice"
             ErrorLog.WriteException(ex)
+            If (Ftp IsNot Nothing) Then
+                Ftp.Dispose()
+            End If
             Return Success
         End Try
     End Function
@@ -594,11 +602,11 @@ Partial Public Class frmFirmwareProgram
                 Success = True
             Else
                 'Create the WaitHandle array
-                ReDim WaitList(progAL.Count - 1)
+                ReDim WaitList(Math.Min(progAL.Count, 64) - 1)
                 ' WaitList is built in the same order as progAL, so the index WaitAny returns also
-                ' locates the entry to remove. WaitAny accepts at most 64 handles, and this list
-                ' never holds more than m_MaxThreads.
-                For Index = 0 To progAL.Count - 1
+                ' locates the entry to remove. WaitAny accepts at most 64 handles, so only the
+                ' first 64 entries are waited on.
+                For Index = 0 To WaitList.Length - 1
                     PItem = CType(progAL.Item(Index), PROGRAMITEM)
                     WaitList(Index) = PItem.IAsync.AsyncWaitHandle
                 Next
