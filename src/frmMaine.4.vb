@@ -686,7 +686,7 @@ UpdateDisplayStartup:
 
     Private Sub listHW_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles listHW.KeyDown
         Try
-            If e.KeyCode = CType(IOUnitImg, Keys) Then
+            If e.KeyCode = Keys.Enter Then
                 DoListSelect()
             End If
         Catch ex As Exception
