@@ -710,8 +710,10 @@ DoReset:
             ErrorLog.WriteException(ex)
             RefreshDisplay = False
         Finally
-            Me.IgnoreClicks = bData
-            Me.Cursor = statepr
+            If Not Me.InvokeRequired Then
+                Me.IgnoreClicks = bData
+                Me.Cursor = statepr
+            End If
         End Try
 
     End Function
