@@ -722,8 +722,9 @@ Partial Public Class frmMaine
                             nodDev.Nodes.Add(nodBox)
                             htForTree.Add(strBoxKey, nodBox)
                         Else
-                            ' Existing box: its image is refreshed to the current state.
+                            ' Existing box: its text and image are refreshed to the current state.
                             nodBox = CType(htForTree(strBoxKey), TreeNode)
+                            nodBox.Text = strBoxText
                             nodBox.ImageIndex = intImage
                             nodBox.SelectedImageIndex = intImage
                             nodTempLast = nodBox.Parent
