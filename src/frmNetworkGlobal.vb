@@ -28,6 +28,7 @@ Public Class frmNetworkGlobal
 	''' </summary>
 	Dim IgnoreClicks As Boolean = True
 	Dim InfoChanged As Boolean
+	Dim LoadFailed As Boolean
 	Dim ListSorter As clsListViewSorter
 	Dim ConflictColor As Drawing.Color = Drawing.Color.Firebrick
 
@@ -52,7 +53,7 @@ Public Class frmNetworkGlobal
             'init others
             ListSorter = New clsListViewSorter
 
-            LoadData()
+            LoadFailed = Not LoadData()
 
             ' Centred a second time because LoadData may grow the form back to the conflicts
             ' height.
@@ -101,7 +102,7 @@ Public Class frmNetworkGlobal
 			Dim AnyChanged As Boolean
 			Dim s As String
 
-			SaveOK = SaveData(MsgShown, AnyChanged)
+			SaveOK = SaveData(MsgShown, AnyChanged) AndAlso Not LoadFailed
 			If SaveOK Then
 				' The reminder appears only when at least one device was actually changed.
 				If AnyChanged Then
