@@ -450,10 +450,10 @@ Public Class frmGroupCache
 
         Dim ConflictExists As Boolean
 
-        Try
-            'If Deleting All Group  rows, exit.
-            If IgnoreClicks Then Exit Sub
+        'If Deleting All Group  rows, exit.
+        If IgnoreClicks Then Exit Sub
 
+        Try
             lvConflicts.BeginUpdate()
             ' The sorter is removed so items are not re-sorted one by one while the list is
             ' filled. SortListView sorts once at the end.

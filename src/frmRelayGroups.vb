@@ -476,9 +476,10 @@ Public Class frmRelayGroups
         Dim HasConflicts As Boolean
         Dim i As Integer
 
+        'do nothing if changing values in the system
+        If IgnoreClicks Then Exit Sub
+
         Try
-            'do nothing if changing values in the system
-            If IgnoreClicks Then Exit Sub
 
             'clear the conflict listview
             lvConflicts.BeginUpdate()

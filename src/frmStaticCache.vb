@@ -548,10 +548,10 @@ Public Class frmStaticCache
         Dim DoConflicts As Boolean
         Dim I As Integer
 
-        Try
+        'Exit if set
+        If IgnoreClicks Then Exit Sub
 
-            'Exit if set
-            If IgnoreClicks Then Exit Sub
+        Try
 
             'Lock the conflict listview since we're going to clear the list
             lvConflicts.BeginUpdate()
