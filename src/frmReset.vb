@@ -124,7 +124,11 @@ Public Class frmReset
         Catch ex As Exception
             ErrorLog.WriteException(ex)
         Finally
-            Me.Close()
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
+            Else
+                Me.Close()
+            End If
         End Try
     End Sub
 
@@ -240,13 +244,13 @@ Public Class frmReset
             End If
 
             ' The bar starts at 5 and must reach at most 95 before "Reset complete" sets 100. For
-            ' example, with an interval of 90: 200 devices advance 1 every 2 devices (200 \ 90),
-            ' and 30 devices advance 3 per device (90 \ 30).
+            ' example, with an interval of 90: 200 devices advance 1 every 3 devices (200 / 90
+            ' rounded up), and 30 devices advance 3 per device (90 \ 30).
             progressInterval = 95 - ProgressBar1.Value
 
             If progressInterval < numBoxes Then
                 progressIncrement = 1
-                numDevicesBeforeIncrement = numBoxes \ progressInterval
+                numDevicesBeforeIncrement = (numBoxes + progressInterval - 1) \ progressInterval
             Else
                 progressIncrement = progressInterval \ numBoxes
                 numDevicesBeforeIncrement = 1
@@ -465,16 +469,16 @@ Public Class frmReset
             Dim rSuccess As Boolean
 
             If boxAL.Count > 0 Then
-                Dim iAsyncs(boxAL.Count - 1) As System.Threading.WaitHandle
+                Dim iAsyncs(Math.Min(boxAL.Count, 64) - 1) As System.Threading.WaitHandle
 
-                For i = 0 To boxAL.Count - 1
+                For i = 0 To iAsyncs.Length - 1
                     boxItem = CType(boxAL.Item(i), BOXITEM)
                     iAsyncs(i) = boxItem.IAsync.AsyncWaitHandle
                 Next
 
                 ' WaitAny returns the index of a signalled handle. iAsyncs is built in the same
                 ' order as boxAL, so that index also selects the matching BOXITEM. WaitAny accepts
-                ' at most 64 handles.
+                ' at most 64 handles, so only the first 64 entries are waited on.
                 Dim waitRetVal As Int32 = System.Threading.WaitHandle.WaitAny(iAsyncs)
                 boxItem = CType(boxAL.Item(waitRetVal), BOXITEM)
                 boxAL.RemoveAt(waitRetVal)
