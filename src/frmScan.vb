@@ -46,6 +46,9 @@ Public Class frmScan
             If m_MaxThreads <= 0 Then
                 m_MaxThreads = 20
             End If
+            If m_MaxThreads > 64 Then
+                m_MaxThreads = 64
+            End If
 
             Me.UpdateStatusDisplay("", 0, False)
             If m_ScanSingle = True Then
@@ -342,12 +345,12 @@ Public Class frmScan
                 If NumBoxes > 0 Then
                     ' Splits the bar range from its current value up to 90 across the boxes. With
                     ' the bar at 40, the range is 50. For 120 boxes, 50 < 120, so the bar moves 1
-                    ' point every 120 \ 50 = 2 boxes. For 10 boxes, it moves 50 \ 10 = 5 points on
-                    ' every box and reaches 90.
+                    ' point every 3 boxes (120 / 50 rounded up). For 10 boxes, it moves 50 \ 10 = 5
+                    ' points on every box and reaches 90.
                     ProgressInterval = 90 - Me.ProgressBar1.Value
                     If ProgressInterval < NumBoxes Then
                         ProgressStep = 1
-                        NumBeforeIncrement = NumBoxes \ ProgressInterval
+                        NumBeforeIncrement = (NumBoxes + ProgressInterval - 1) \ ProgressInterval
                     Else
                         ProgressStep = ProgressInterval \ NumBoxes
                         NumBeforeIncrement = 1
