@@ -254,6 +254,7 @@ Partial Public Class frmSendMonitor
                     ' it off and back on forces a re-sort, which places the renamed item correctly
                     ' and redraws its new text.
                     lb1.Sorted = False
+                    If entry.IsDefault Then selNameLbl = selNameLbl & " - (default)"
                     CType(lb1.Items(selIdx), clsItemForList).ItemDesc = selNameLbl
                     ' Reloads the text boxes from the saved entry and clears the password, the
                     ' same as a user selection would.
