@@ -143,7 +143,7 @@ Public Class frmUpdate
             ErrorLog.WriteException(ex)
         Finally
             ' The dialog always closes, whatever the outcome.
-            Me.Close()
+            Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -227,9 +227,9 @@ Public Class frmUpdate
             If MaxProgressToAllocate < NumBoxes Then
                 intProgressInterval = 1
                 ' Worked example: the bar is at 5, so 90 points remain. With 200 devices the bar
-                ' moves 1 point every 200 \ 90 = 2 devices. With 30 devices it moves 90 \ 30 = 3
-                ' points per device and ends at 95.
-                intNumBeforeIncrement = NumBoxes \ MaxProgressToAllocate
+                ' moves 1 point every 3 devices (200 / 90 rounded up). With 30 devices it moves
+                ' 90 \ 30 = 3 points per device and ends at 95.
+                intNumBeforeIncrement = (NumBoxes + MaxProgressToAllocate - 1) \ MaxProgressToAllocate
             Else
                 intProgressInterval = MaxProgressToAllocate \ NumBoxes
                 intNumBeforeIncrement = 1
@@ -541,11 +541,11 @@ Public Class frmUpdate
             End If
 
             'Get the number of device threads
-            ReDim objWaitHandles((boxAL.Count - 1))
+            ReDim objWaitHandles((Math.Min(boxAL.Count, 64) - 1))
 
             'Enumerate through the array and grab the WaitHandle
             '   for each IAsync object in the AL
-            For intThread = 0 To (boxAL.Count - 1)
+            For intThread = 0 To (objWaitHandles.Length - 1)
                 objBoxItem = CType(boxAL(intThread), BOXITEM)
                 ' Handles are collected in list order, so the index WaitAny returns is also the
                 ' index of the finished item in boxAL.
