@@ -472,7 +472,8 @@ Module modDeviceInfo
             If (NumVals < 4) Then
                 Dim tmp As Integer
                 For tmp = NumVals + 1 To 4
-                    RetVal &= ",0"
+                    If (RetVal <> "") Then RetVal &= ","
+                    RetVal &= "0"
                 Next
             End If
 
