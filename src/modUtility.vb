@@ -759,7 +759,7 @@ Module modUtility
             Dim retBool As Boolean
 
             retBool = False
-            If AllDigits(PortNum) Then
+            If Len(PortNum) > 0 AndAlso AllDigits(PortNum) Then
                 If Val(PortNum) >= 0 And Val(PortNum) <= 65535 Then
                     retBool = True
                 End If
