@@ -140,6 +140,24 @@ Public Class DatabaseTests
         Assert.Equal("SPARE", Ignored(0).BoxName)
     End Sub
 
+    ''' <summary>
+    ''' A subnet's address text must start the box address: "10." inside 127.0.10.5 is no match.
+    ''' </summary>
+    <Fact>
+    Public Sub SubnetMatchesOnlyTheStartOfAnAddress()
+        Dim Subnet As New dbSubnet, Mask As String = "", Gateway As String = ""
+        Subnet.Subnet = "10.xxx.xxx.xxx" : Subnet.Description = "TEN" : Subnet.SeqNum = "010000000000"
+        Subnet.NetMask = "255.0.0.0" : Subnet.Gateway = "10.0.0.1"
+        Assert.True(m_Db.AddSubnet(Subnet))
+        Assert.True(m_Db.AddBox(NewBox("FF-FF-FF-00-00-01", "127.0.10.5")))
+        Assert.True(m_Db.AddBox(NewBox("FF-FF-FF-00-00-02", "10.0.0.7")))
+
+        Assert.Equal(1, m_Db.AddFoundAddressesToPool())
+        Assert.False(m_Db.GetSubnetSettingsForIP("127.0.10.5", Mask, Gateway))
+        Assert.True(m_Db.GetSubnetSettingsForIP("10.0.0.7", Mask, Gateway))
+        Assert.Equal("255.0.0.0", Mask)
+    End Sub
+
     <Fact>
     Public Sub NetOptionsStartOnThisMachineAndUpdate()
         Dim Opts As dbNetOption = Nothing

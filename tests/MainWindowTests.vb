@@ -68,6 +68,32 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
+    ''' A box sits under the subnet that its address starts with, and a rebuilt tree shows its new
+    ''' name.
+    ''' </summary>
+    <Fact>
+    Public Sub TreeShowsEachBoxUnderItsSubnetWithItsCurrentName()
+        Dim Main As frmMaine = frmMaine.DefInstance
+        Dim Subnet As New dbSubnet, Box As New dbBox
+        Subnet.Subnet = "10.xxx.xxx.xxx" : Subnet.Description = "TEN" : Subnet.SeqNum = "010000000000"
+        Subnet.NetMask = "255.0.0.0" : Subnet.Gateway = "10.0.0.1"
+        Box.MacNum = "FF-FF-FF-00-00-01" : Box.IPAddr = "127.0.10.5" : Box.BoxName = "LOBBY"
+        Box.ScanState = ScanStates.StateLoaded : Box.LastUpdateName = "local" : Box.LastUpdateTime = ""
+        Box.StartupRev = "1.00"
+        Assert.True(dbAccess.AddSubnet(Subnet))
+        Assert.True(dbAccess.AddBox(Box))
+        Main.Show()
+        Main.TimerStartup.Enabled = False
+        Assert.True(Main.RefreshDisplay(False, True, True, True))
+        Assert.True(dbAccess.SetBoxName(Box.MacNum, "FRONT DESK"))
+        Assert.True(Main.RefreshDisplay(False, True, True, True))
+
+        Assert.Equal(1, Main.treeHW.Nodes.Count)
+        Assert.Equal(" Miscellaneous ", Main.treeHW.Nodes(0).Text)
+        Assert.Equal("FRONT DESK", Main.treeHW.Nodes(0).Nodes(0).Nodes(0).Text)
+    End Sub
+
+    ''' <summary>
     ''' A new dial code carries the group's remaining members with it; the old code keeps none.
     ''' </summary>
     <Fact>
