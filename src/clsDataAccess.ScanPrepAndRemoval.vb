@@ -32,7 +32,7 @@ Partial Public Class clsDataAccess
         Dim fld As String
         Dim NewCode As clsCodeItem
         Dim chkBox As Boolean
-        Dim DataReader As OleDbDataAdapter
+        Dim dbAdapter As OleDbDataAdapter
         Dim tmpDS As DataSet
         Dim tmpRow As DataRow
         Dim tmpCode As String
@@ -98,10 +98,10 @@ Partial Public Class clsDataAccess
 
             If QueryOK Then
 
-                DataReader = New OleDbDataAdapter(SQLStmt, dbConn)
+                dbAdapter = New OleDbDataAdapter(SQLStmt, dbConn)
 
                 tmpDS = New DataSet
-                DataReader.Fill(tmpDS, TableName)
+                dbAdapter.Fill(tmpDS, TableName)
 
                 For Each tmpRow In tmpDS.Tables(TableName).Rows
 
@@ -142,10 +142,10 @@ Partial Public Class clsDataAccess
                 ReadOK = True
 
                 tmpDS.Dispose()
-                DataReader.Dispose()
+                dbAdapter.Dispose()
 
                 tmpDS = Nothing
-                DataReader = Nothing
+                dbAdapter = Nothing
 
             End If
 

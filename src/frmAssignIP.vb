@@ -484,19 +484,19 @@ Public Class frmAssignIP
         Dim Boxes() As dbBox
         Dim NumBoxes As Integer
         Dim LaxCondition As BoxConditions
-        Dim SelectedIdxs As System.Collections.ArrayList
+        Dim CheckedMacs As System.Collections.ArrayList
         Dim idx As Integer
 
         Try
             Me.lv1.BeginUpdate()
             Me.lv1.ListViewItemSorter = Nothing
-            SelectedIdxs = New System.Collections.ArrayList
+            CheckedMacs = New System.Collections.ArrayList
 
             ' Checked rows are remembered by MAC text rather than index, because the list is
             ' rebuilt and may come back in a different order or with rows missing.
             If Me.lv1.CheckedItems.Count > 0 Then
                 For idx = 0 To Me.lv1.CheckedItems.Count - 1
-                    SelectedIdxs.Add(Me.lv1.CheckedItems(idx).Text)
+                    CheckedMacs.Add(Me.lv1.CheckedItems(idx).Text)
                 Next
             End If
 
@@ -534,7 +534,7 @@ Public Class frmAssignIP
                             MyItem.SubItems.Add(Boxes(idx).BoxName)
                             MyItem.SubItems.Add(Boxes(idx).IPAddr)
                             MyItem.SubItems.Add("")
-                            MyItem.Checked = SelectedIdxs.Contains(MacNum)
+                            MyItem.Checked = CheckedMacs.Contains(MacNum)
                             Me.lv1.Items.Add(MyItem)
                             m_ItemTable.Add(MacNum, MyItem)
                         Next 'idx

@@ -320,8 +320,8 @@ UpdateDisplayStartup:
         Dim lReply As Integer
         Dim msg As String
         Dim strCaption As String
-        Dim blnCancelOp As Boolean
-        Dim blnFormClosed As Boolean
+        Dim blnTriedReset As Boolean
+        Dim blnTriedUpdate As Boolean
         Try
             If SnapshotMode Then
                 msg = "Performing a full system scan will exit snapshot mode.  Do you want to continue?"
@@ -335,7 +335,7 @@ UpdateDisplayStartup:
             ' AndAlso means CheckUpdateResetBeforeContinue is not called when the user declined to
             ' leave snapshot mode. Snapshot mode is exited only after both checks pass, so a
             ' cancel leaves it in place.
-            If boContinue AndAlso CheckUpdateResetBeforeContinue(False, True, blnFormClosed, blnCancelOp) AndAlso Not blnCancelOp Then
+            If boContinue AndAlso CheckUpdateResetBeforeContinue(False, True, blnTriedUpdate, blnTriedReset) AndAlso Not blnTriedReset Then
                 'Exit snapshot mode
                 If SnapshotMode Then ExitSnapshotMode()
                 'Performing a full scan of all devices
@@ -457,8 +457,8 @@ UpdateDisplayStartup:
         Dim strMsg As String
         Dim strCaption As String
         Dim lRet As Integer
-        Dim blnFormClosed As Boolean
-        Dim blnCancelOp As Boolean
+        Dim blnTriedUpdate As Boolean
+        Dim blnTriedReset As Boolean
         Try
             If SnapshotMode Then
                 If treeHW.GetNodeCount(True) = 0 Then
@@ -475,7 +475,7 @@ UpdateDisplayStartup:
                 End If
             Else
                 ' Check for changes or required updates/resets
-                If CheckUpdateResetBeforeContinue(True, True, blnFormClosed, blnCancelOp) Then
+                If CheckUpdateResetBeforeContinue(True, True, blnTriedUpdate, blnTriedReset) Then
                     'Remove all devices from the working database
                     dbAccess.DeleteAllBoxes()
                     'Write the tool version into the system database for file compatability checks
@@ -542,12 +542,12 @@ UpdateDisplayStartup:
 
     Private Sub mnuUpdateChanged_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUpdateChanged.Click
         Dim blnConflictsExist As Boolean
-        Dim blnAllUpdated As Boolean
-        Dim blnAnyUpdated As Boolean
+        Dim blnCanceled As Boolean
+        Dim blnResetAsked As Boolean
         Dim blnFormClosed As Boolean
         Dim strMsg As String
         Dim lReply As Integer
-        Dim blnUpdateConflicts As Boolean
+        Dim blnTriedReset As Boolean
         Try
             'Make sure that we are not running in snapshot mode
             If SnapshotMode Then
@@ -579,7 +579,7 @@ UpdateDisplayStartup:
             ' afterward.
             If lReply = MsgBoxResult.Yes Then
                 'Update all the available changed devices on the network
-                Call PerformSystemUpdate(False, "", blnAllUpdated, blnAnyUpdated, blnUpdateConflicts)
+                Call PerformSystemUpdate(False, "", blnCanceled, blnResetAsked, blnTriedReset)
                 'Update the display due to the change in the device(s)
                 RefreshDisplay(False, True, True, True)
             End If
@@ -593,14 +593,14 @@ UpdateDisplayStartup:
 
     Private Sub mnuUpdateSingle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUpdateSingle.Click
         Dim blnConflictsExist As Boolean
-        Dim blnAllUpdated As Boolean
-        Dim blnAnyUpdated As Boolean
+        Dim blnCanceled As Boolean
+        Dim blnResetAsked As Boolean
         Dim blnFormClosed As Boolean
         Dim strBoxNum As String = Nothing
         Dim strName As String = Nothing
         Dim strMsg As String
         Dim lReply As Integer
-        Dim blnUpdateConflicts As Boolean
+        Dim blnTriedReset As Boolean
         Try
             'Make sure that we are not running in snapshot mode
             If SnapshotMode Then Return
@@ -635,7 +635,7 @@ UpdateDisplayStartup:
             End If
             If lReply = MsgBoxResult.Yes Then
                 'Update the single selected device
-                Call PerformSystemUpdate(False, strBoxNum, blnAllUpdated, blnAnyUpdated, blnUpdateConflicts)
+                Call PerformSystemUpdate(False, strBoxNum, blnCanceled, blnResetAsked, blnTriedReset)
                 'Update the display due to the change in the device(s)
                 RefreshDisplay(False, True, True, True)
             End If

@@ -648,8 +648,8 @@ DoReset:
 
         Dim bErr As Boolean
         Dim bRet As Boolean
-        Dim bData As Boolean
-        Dim statepr As Cursor
+        Dim OldIgnoreClicks As Boolean
+        Dim OldCursor As Cursor
 
         Try
 
@@ -665,10 +665,10 @@ DoReset:
                 ' IgnoreClicks is saved and restored in Finally, so a nested call does not clear
                 ' the outer call's suppression. It stops the AfterSelect and tab handlers from
                 ' loading forms while nodes are rebuilt.
-                bData = Me.IgnoreClicks
+                OldIgnoreClicks = Me.IgnoreClicks
                 Me.IgnoreClicks = True
 
-                statepr = Me.Cursor
+                OldCursor = Me.Cursor
                 Me.Cursor = Cursors.WaitCursor
 
                 If ClearTreeFirst Then
@@ -711,8 +711,8 @@ DoReset:
             RefreshDisplay = False
         Finally
             If Not Me.InvokeRequired Then
-                Me.IgnoreClicks = bData
-                Me.Cursor = statepr
+                Me.IgnoreClicks = OldIgnoreClicks
+                Me.Cursor = OldCursor
             End If
         End Try
 

@@ -125,7 +125,7 @@ Public Class frmScan
 
     Private Function PerformScan() As Boolean
 
-        Dim BoxID As Boolean
+        Dim CacheChanged As Boolean
         Dim Result As Boolean
         Dim HadError As Boolean
         Dim HasConflicts As Boolean
@@ -257,7 +257,7 @@ Public Class frmScan
                 HadError = True
             End If
 
-            Result = dbAccess.BuildStaticCache(BoxID, False)
+            Result = dbAccess.BuildStaticCache(CacheChanged, False)
             If Result = False Then
                 HadError = True
             End If

@@ -364,7 +364,7 @@ Partial Public Class frmSendMonitor
                     Dim createOK As Boolean
                     Dim ftpMode As Integer
                     Dim errStr As String
-                    Dim netCredits As dbNetOption
+                    Dim NetOption As dbNetOption
 
                     ' These progress values are fixed stage markers, not measured transfer
                     ' progress.
@@ -392,8 +392,8 @@ Partial Public Class frmSendMonitor
                     ProgressBar1.Value = 30
 
                     ' If the network options cannot be read, FTP mode 0 is used.
-                    If dbAccess.GetNetOptions(netCredits) Then
-                        ftpMode = netCredits.FTPMode
+                    If dbAccess.GetNetOptions(NetOption) Then
+                        ftpMode = NetOption.FTPMode
                     Else
                         ftpMode = 0
                     End If

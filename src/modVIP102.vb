@@ -62,7 +62,7 @@ Module modVIP102
     Public Sub Main()
 
         Dim ConnStr As String = ""
-        Dim AppAlreadyRunning As Boolean
+        Dim IsFirstInstance As Boolean
 
         Dim CreatedNew As Boolean
         Dim ImportDB As clsImportDB
@@ -103,8 +103,8 @@ Module modVIP102
                 ' The third argument receives True only when this call created the mutex, so a
                 ' False value means another copy already holds the name and start-up stops with an
                 ' information message.
-                AppMutex = New System.Threading.Mutex(False, "NortavioVIP102ToolMutex", AppAlreadyRunning)
-                If AppAlreadyRunning = False Then
+                AppMutex = New System.Threading.Mutex(False, "NortavioVIP102ToolMutex", IsFirstInstance)
+                If IsFirstInstance = False Then
                     MsgBtns = CInt(MsgBoxStyle.OkOnly) + CInt(MsgBoxStyle.Information)
                     ExitMsg = WhoAmITitle & " is already running."
                     OK = False
