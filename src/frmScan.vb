@@ -597,7 +597,7 @@ Public Class frmScan
 
     ''' <summary>
     ''' Waits for whichever transfer finishes first, then records its result. Returns True only if
-    ''' the files were fetched, read and the box reached FilesAnalyzed, or if the list was already
+    ''' the files were fetched, read and the box reached StateLoaded, or if the list was already
     ''' empty. The finished entry is always removed from the list, so callers make progress even on
     ''' failure.
     ''' </summary>
@@ -665,7 +665,7 @@ Public Class frmScan
                 CurrBox.BoxFTP = Nothing
 
                 If GetFileResult = True Then
-                    ' The states advance in order, GotFiles then FilesAnalyzed. A failure at any
+                    ' The states advance in order, StateGotFiles then StateLoaded. A failure at any
                     ' step leaves the box at the last state reached and returns False.
                     If dbAccess.SetBoxScanState(MacNum, ScanStates.StateGotFiles) = True Then
                         Result = ReadAllFiles(MacNum, CurrBox.FilePath, _

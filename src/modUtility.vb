@@ -527,7 +527,7 @@ Module modUtility
         End Try
     End Function
 
-    'validation routine for CID (Company Identifier)
+    'validation routine for CID (Caller ID)
     'format: nnn-nnn-nnnn
     Public Function ValidCID(ByVal CIDStr As String) As Boolean
         ' This accepts three digits, three digits and four digits joined by hyphens, e.g.
