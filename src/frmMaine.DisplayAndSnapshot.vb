@@ -390,7 +390,7 @@ DoReset:
                     ByVal SnapToolVers As String, _
                     ByVal DoRefresh As Boolean)
         Dim strText As String
-        Dim strPos As String
+        Dim intPos As Integer
         Dim strFN As String
 
 
@@ -399,12 +399,12 @@ DoReset:
             Me.mnuSnapshotMode.Text = "Exit Snapshot &Mode"
             Me.mnuAddSampleDevices.Enabled = True
             If Len(FileName) > 0 Then
-                ' Takes the text after the last "\" or "/". For example, "C:\snaps\a.vsn" gives
-                ' position 9 and the name "a.vsn". A path ending in a separator gives no name, and
+                ' Takes the text after the last "\" or "/". For example, "C:\snaps\a.mdb" gives
+                ' position 9 and the name "a.mdb". A path ending in a separator gives no name, and
                 ' the title shows "Snapshot Mode".
-                strPos = CType(Math.Max(InStrRev(FileName, "\"), InStrRev(FileName, "/")), String)
-                If CType(strPos, Double) > 0 And CType(strPos, Double) < Len(FileName) Then
-                    strFN = Mid$(FileName, CType(strPos, Integer) + 1)
+                intPos = Math.Max(InStrRev(FileName, "\"), InStrRev(FileName, "/"))
+                If intPos > 0 And intPos < Len(FileName) Then
+                    strFN = Mid$(FileName, intPos + 1)
                 End If
             End If
 
