@@ -507,13 +507,13 @@ Public Class frmChannels
                     .CIDNumber = txtCIDNumber.Text
                 End If
                 If DEVINFO(DevType).HasChannelCodec Then
-                    .CodecType = CInt(cboCodecType.SelectedIndex)
+                    .CodecType = cboCodecType.SelectedIndex
                 End If
 
                 If DEVINFO(DevType).HasChannelCallFwd Then
                     .FwdBusy = txtFwdBusy.Text
                     .FwdNoAnswer = txtFwdNoAnswer.Text
-                    .NumRings = CInt(cboNumRings.SelectedIndex)
+                    .NumRings = cboNumRings.SelectedIndex
                 End If
 
                 If DEVINFO(DevType).HasChannelInputVol Then

@@ -784,8 +784,8 @@ DoReset:
             ErrorLog.WriteException(ex)
             RemoveBoxNode = False
         Finally
-            intNum = CType(dbAccess.GetNumBoxes(), Integer)
-            intOther = CType(dbAccess.GetNumBoxes(4), Integer)
+            intNum = dbAccess.GetNumBoxes()
+            intOther = dbAccess.GetNumBoxes(4)
             SetStatusText(intNum, intOther)
         End Try
 

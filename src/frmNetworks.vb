@@ -174,8 +174,8 @@ Public Class frmNetworks
             CurrentRow = grdSubnets.CurrentRowIndex
             If CurrentRow >= 0 Then
 
-                Subnet = CStr(CType(grdSubnets.Item(CurrentRow, SubDescCol), String))
-                ToDelete = CStr(CType(grdSubnets.Item(CurrentRow, SubnetCol), String))
+                Subnet = CStr(grdSubnets.Item(CurrentRow, SubDescCol))
+                ToDelete = CStr(grdSubnets.Item(CurrentRow, SubnetCol))
 
                 If Len(Subnet) > 0 Then
                     Msg = "Delete '" & Subnet & "' and its associated IP addresses?"
@@ -279,7 +279,7 @@ Public Class frmNetworks
         Try
             CurrentRow = grdSubnets.CurrentRowIndex
             If CurrentRow >= 0 Then
-                Subnet = CStr(CType(grdSubnets.Item(CurrentRow, SubnetCol), String))
+                Subnet = CStr(grdSubnets.Item(CurrentRow, SubnetCol))
 
                 dlgFrmSubnet = New frmSubnet
                 dlgFrmSubnet.Subnet = Subnet

@@ -515,8 +515,8 @@ Public Class frmRelayGroups
                         'add the conflicts to the listview
                         For i = 0 To NumEntries - 1
                             'add the conflicting entries from the database
-                            AddConflictListItem(CStr(Entries(i).MacNum), _
-                                CStr(Entries(i).GroupName), False)
+                            AddConflictListItem(Entries(i).MacNum, _
+                                Entries(i).GroupName, False)
 
                         Next i
 

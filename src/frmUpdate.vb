@@ -353,7 +353,7 @@ Public Class frmUpdate
                         Try
                             ' No callback is passed. Completion is picked up by waiting on the
                             ' async wait handles in WaitForAndProcessThread.
-                            LocalASync = CType(FTPDeleg.BeginInvoke(strIPAddr, strDirectory, strMacNum, intDeviceType, m_FTPMode, intChannels, intInputs, intRelays, blnUnbalancedAsCheckedAtUpdate, Nothing, Nothing), IAsyncResult)
+                            LocalASync = FTPDeleg.BeginInvoke(strIPAddr, strDirectory, strMacNum, intDeviceType, m_FTPMode, intChannels, intInputs, intRelays, blnUnbalancedAsCheckedAtUpdate, Nothing, Nothing)
                         Catch ex As Exception
                             ErrorLog.WriteException(ex)
                         End Try
