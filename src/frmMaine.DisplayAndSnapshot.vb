@@ -785,7 +785,7 @@ DoReset:
             RemoveBoxNode = False
         Finally
             intNum = dbAccess.GetNumBoxes()
-            intOther = dbAccess.GetNumBoxes(4)
+            intOther = dbAccess.GetNumBoxes(ScanStates.StateLoaded)
             SetStatusText(intNum, intOther)
         End Try
 

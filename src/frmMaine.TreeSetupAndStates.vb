@@ -154,7 +154,7 @@ Partial Public Class frmMaine
 
             ' Update and reset flags are recomputed across all devices, with an empty MacNum. That
             ' is the only way these calls can clear the form-level flags.
-            If dbAccess.GetNumBoxes(4) > 0 Then
+            If dbAccess.GetNumBoxes(ScanStates.StateLoaded) > 0 Then
                 If dbAccess.AnyBoxesRequireUpdate Then
                     SetUpdateRequired(True, "")
                 Else
@@ -273,9 +273,9 @@ Partial Public Class frmMaine
                     strKey = BuildBoxKey(MacNum)
                     If DoesNodeExist(strKey) Then
                         nodTemp = CType(htForTree(strKey), TreeNode)
-                        If (nodTemp.ImageIndex = 4) Or (nodTemp.ImageIndex = 7) Or (nodTemp.ImageIndex = 8) Then
-                            nodTemp.ImageIndex = 9
-                            nodTemp.SelectedImageIndex = 9
+                        If (nodTemp.ImageIndex = BoxImg) Or (nodTemp.ImageIndex = BoxBlueImg) Or (nodTemp.ImageIndex = BoxGreenImg) Then
+                            nodTemp.ImageIndex = BoxYellowImg
+                            nodTemp.SelectedImageIndex = BoxYellowImg
                         End If
                     End If
 
@@ -283,8 +283,8 @@ Partial Public Class frmMaine
                     ' child list can hold a match. Only the first match is changed.
                     For Each nodAdjust In listHW.Items
                         If nodAdjust.Tag = strKey Then   'Object pointer is BOX key, not IP address
-                            If (nodAdjust.ImageIndex = 4) Or (nodAdjust.ImageIndex = 7) Or (nodAdjust.ImageIndex = 8) Then
-                                nodAdjust.ImageIndex = 9
+                            If (nodAdjust.ImageIndex = BoxImg) Or (nodAdjust.ImageIndex = BoxBlueImg) Or (nodAdjust.ImageIndex = BoxGreenImg) Then
+                                nodAdjust.ImageIndex = BoxYellowImg
                             End If
                             Exit For
                         End If
@@ -327,14 +327,14 @@ Partial Public Class frmMaine
                     If DoesNodeExist(strKey) Then
                         nodTemp = CType(htForTree(strKey), TreeNode)
                         If IsRequired Then
-                            If nodTemp.ImageIndex = 4 Then
-                                nodTemp.ImageIndex = 8
-                                nodTemp.SelectedImageIndex = 8
+                            If nodTemp.ImageIndex = BoxImg Then
+                                nodTemp.ImageIndex = BoxGreenImg
+                                nodTemp.SelectedImageIndex = BoxGreenImg
                             End If
                         Else
-                            If nodTemp.ImageIndex = 8 Then
-                                nodTemp.ImageIndex = 4
-                                nodTemp.SelectedImageIndex = 4
+                            If nodTemp.ImageIndex = BoxGreenImg Then
+                                nodTemp.ImageIndex = BoxImg
+                                nodTemp.SelectedImageIndex = BoxImg
                             End If
                         End If
                     End If
@@ -342,12 +342,12 @@ Partial Public Class frmMaine
                     For Each nodAdjust In listHW.Items
                         If nodAdjust.Tag = strKey Then
                             If IsRequired Then
-                                If nodAdjust.ImageIndex = 4 Then
-                                    nodAdjust.ImageIndex = 8
+                                If nodAdjust.ImageIndex = BoxImg Then
+                                    nodAdjust.ImageIndex = BoxGreenImg
                                 End If
                             Else
-                                If nodAdjust.ImageIndex = 8 Then
-                                    nodAdjust.ImageIndex = 4
+                                If nodAdjust.ImageIndex = BoxGreenImg Then
+                                    nodAdjust.ImageIndex = BoxImg
                                 End If
                             End If
                             Exit For
@@ -433,14 +433,14 @@ Partial Public Class frmMaine
                     If DoesNodeExist(strKey) Then
                         nodTemp = CType(htForTree(strKey), TreeNode)
                         If IsRequired Then
-                            If (nodTemp.ImageIndex = 4) Or (nodTemp.ImageIndex = 8) Then
-                                nodTemp.ImageIndex = 7
-                                nodTemp.SelectedImageIndex = 7
+                            If (nodTemp.ImageIndex = BoxImg) Or (nodTemp.ImageIndex = BoxGreenImg) Then
+                                nodTemp.ImageIndex = BoxBlueImg
+                                nodTemp.SelectedImageIndex = BoxBlueImg
                             End If
                         Else
-                            If nodTemp.ImageIndex = 7 Then
-                                nodTemp.ImageIndex = 4
-                                nodTemp.SelectedImageIndex = 4
+                            If nodTemp.ImageIndex = BoxBlueImg Then
+                                nodTemp.ImageIndex = BoxImg
+                                nodTemp.SelectedImageIndex = BoxImg
                             End If
                         End If
                     End If
@@ -448,12 +448,12 @@ Partial Public Class frmMaine
                     For Each nodAdjust In listHW.Items
                         If nodAdjust.Tag = strKey Then
                             If IsRequired Then
-                                If (nodAdjust.ImageIndex = 4) Or (nodAdjust.ImageIndex = 8) Then
-                                    nodAdjust.ImageIndex = 7
+                                If (nodAdjust.ImageIndex = BoxImg) Or (nodAdjust.ImageIndex = BoxGreenImg) Then
+                                    nodAdjust.ImageIndex = BoxBlueImg
                                 End If
                             Else
-                                If nodAdjust.ImageIndex = 7 Then
-                                    nodAdjust.ImageIndex = 4
+                                If nodAdjust.ImageIndex = BoxBlueImg Then
+                                    nodAdjust.ImageIndex = BoxImg
                                 End If
                             End If
                             Exit For
@@ -638,7 +638,7 @@ Partial Public Class frmMaine
                             ' may have changed.
                             nodSub.Text = strSubnetText
                         Else
-                            nodSub = New TreeNode(strSubnetText, 0, 0)
+                            nodSub = New TreeNode(strSubnetText, NetImg, NetImg)
                             nodSub.Tag = strSubnetKey
                             treeHW.Nodes.Add(nodSub)
                             htForTree.Add(strSubnetKey, nodSub)
@@ -651,27 +651,27 @@ Partial Public Class frmMaine
                             nodDev = CType(htForTree(strDevTypeKey), TreeNode)
                         Else
                             Select Case intType
-                                Case 0
-                                    intImage = 1
-                                Case 1
-                                    intImage = 2
-                                Case 2
-                                    intImage = 3
-                                Case 3
+                                Case DeviceTypes.DevPage
+                                    intImage = PageImg
+                                Case DeviceTypes.DevStation
+                                    intImage = StnImg
+                                Case DeviceTypes.DevTrunk
+                                    intImage = TrunkImg
+                                Case DeviceTypes.DevOWSpkr
                                     intImage = OWSpkrImg
-                                Case 4
+                                Case DeviceTypes.DevTBSpkr
                                     intImage = TBSpkrImg
-                                Case 5
+                                Case DeviceTypes.DevTieLine
                                     intImage = TieLineImg
-                                Case 6
+                                Case DeviceTypes.DevIOUnit
                                     intImage = IOUnitImg
-                                Case 7
+                                Case DeviceTypes.DevFeatureServer
                                     intImage = ServerImg
-                                Case 8
+                                Case DeviceTypes.DevAsterisk
                                     intImage = AsteriskImg
                                 Case Else
-                                    ' Unknown device types fall back to image 4.
-                                    intImage = 4
+                                    ' Unknown device types fall back to BoxImg.
+                                    intImage = BoxImg
                             End Select
 
                             Dim strTemp As String = ""
@@ -692,27 +692,27 @@ Partial Public Class frmMaine
                             htForTree.Add(strDevTypeKey, nodDev)
                         End If
 
-                        ' Maps scan state to an image. Only state 4 counts as loaded. Within it,
-                        ' update-required takes precedence over reset-required.
-                        If intState = 0 Then
+                        ' Maps scan state to an image. Only StateLoaded counts as loaded. Within
+                        ' it, update-required takes precedence over reset-required.
+                        If intState = ScanStates.StateUnknown Then
                             'Canceled box - Will be deleted after data is stable
-                            intImage = 5
-                        ElseIf intState = 5 Then
+                            intImage = BoxFadedImg
+                        ElseIf intState = ScanStates.StateRescan Then
                             'Ignore box
-                            intImage = 9
-                        ElseIf intState = 4 Then
+                            intImage = BoxYellowImg
+                        ElseIf intState = ScanStates.StateLoaded Then
                             'Configured box
                             intNumLoaded += 1   'Add to the number of loaded boxes for status display
                             If arrBoxData(intBoxRow).UpdateRequired Then
-                                intImage = 7
+                                intImage = BoxBlueImg
                             ElseIf arrBoxData(intBoxRow).ResetRequired Then
-                                intImage = 8
+                                intImage = BoxGreenImg
                             Else
-                                intImage = 4
+                                intImage = BoxImg
                             End If
                         Else
                             'not configured - show as disabled
-                            intImage = 6
+                            intImage = BoxRedImg
                         End If
 
                         Dim strBoxKey As String = BuildBoxKey(strMac)
