@@ -234,7 +234,7 @@ Partial Public Class clsDataAccess
 
             sTable = "BOXES"
             sSQL = "SELECT DISTINCT DialCodeLength FROM BOXES " & _
-                   "WHERE ScanState=" & CStr(4)
+                   "WHERE ScanState=" & CStr(ScanStates.StateLoaded)
 
             DA = New OleDbDataAdapter(sSQL, dbConn)
             dsData = New DataSet

@@ -51,7 +51,7 @@ Partial Public Class clsDataAccess
 
             ' Rows whose ScanState is 0 or 6 keep their state; every other row with this IP,
             ' however many there are, is set to 5.
-            Dim cmdText As String = "UPDATE BOXES SET ScanState=" & 5 & " WHERE (IPAddress='" & FixString(IPAddr) & "') AND (ScanState <> " & 0 & ") AND (ScanState <> " & 6 & ")"
+            Dim cmdText As String = "UPDATE BOXES SET ScanState=" & ScanStates.StateRescan & " WHERE (IPAddress='" & FixString(IPAddr) & "') AND (ScanState <> " & ScanStates.StateUnknown & ") AND (ScanState <> " & ScanStates.StateIPConflict & ")"
             Dim cmd As New OleDbCommand(cmdText, dbConn)
             Dim res As Integer = cmd.ExecuteNonQuery()
 
@@ -70,7 +70,7 @@ Partial Public Class clsDataAccess
         Try
             SetRescanRequiredByMac = False
 
-            Dim cmdText As String = "UPDATE BOXES SET ScanState=" & 5 & " WHERE MacNum='" & FixString(MacNum) & "'"
+            Dim cmdText As String = "UPDATE BOXES SET ScanState=" & ScanStates.StateRescan & " WHERE MacNum='" & FixString(MacNum) & "'"
             Dim cmd As New OleDbCommand(cmdText, dbConn)
             Dim res As Integer = cmd.ExecuteNonQuery()
 
@@ -96,7 +96,7 @@ Partial Public Class clsDataAccess
             ' returns False.
             If cond.Length > 0 Then
                 ' Only rows with ScanState 4 are flagged; zero matching rows still returns True.
-                Dim cmdText As String = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & 4 & ") AND " & cond
+                Dim cmdText As String = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & ScanStates.StateLoaded & ") AND " & cond
                 Dim cmd As New OleDbCommand(cmdText, dbConn)
                 Dim res As Integer = cmd.ExecuteNonQuery()
 
@@ -118,7 +118,7 @@ Partial Public Class clsDataAccess
             If cond.Length > 0 Then
                 ' Same rule as for relay groups: ScanState 4 only, and zero matches still returns
                 ' True.
-                Dim cmdText As String = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & 4 & ") AND " & cond
+                Dim cmdText As String = "UPDATE BOXES SET UpdateRequired=True WHERE (ScanState=" & ScanStates.StateLoaded & ") AND " & cond
                 Dim cmd As New OleDbCommand(cmdText, dbConn)
                 Dim res As Integer = cmd.ExecuteNonQuery()
 
@@ -458,7 +458,7 @@ Partial Public Class clsDataAccess
             ' with ScanState 4 are listed.
             Dim cmdText As String = "SELECT B.BoxName, B.DevType, C.MacNum, C.Channel, C.dialcode, C.cidname, C.cidnumber, N.EditDHCP, N.EditIP FROM " & _
                                         "(Channels AS C INNER JOIN BOXES AS B ON C.MacNum=B.MacNum) INNER JOIN NETWORK AS N ON B.MacNum=N.MacNum " & _
-                                        "WHERE (B.ScanState=" & 4 & ") ORDER BY B.BoxName, C.MacNum, C.Channel"
+                                        "WHERE (B.ScanState=" & ScanStates.StateLoaded & ") ORDER BY B.BoxName, C.MacNum, C.Channel"
 
             Dim Dummy As Boolean
             Dim DummyIP As String

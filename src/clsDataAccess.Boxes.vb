@@ -226,7 +226,7 @@ Partial Public Class clsDataAccess
         Try
             ' ScanState 4 is the value GetAllMacs uses for loaded boxes, so only loaded boxes are
             ' counted.
-            sql = "SELECT COUNT(*) FROM BOXES WHERE (UpdateRequired=True) AND (ScanState=" & CStr(4) & ")"
+            sql = "SELECT COUNT(*) FROM BOXES WHERE (UpdateRequired=True) AND (ScanState=" & CStr(ScanStates.StateLoaded) & ")"
             cmd = New OleDbCommand(sql, dbConn)
             cnt = CInt(cmd.ExecuteScalar())
             If cnt > 0 Then ok = True
@@ -255,7 +255,7 @@ Partial Public Class clsDataAccess
             D = BuildDevCondition("DevType", CondType)
             ' If BuildDevCondition gives nothing, no query runs and the result is False.
             If D.Length > 0 Then
-                sql = "SELECT COUNT(*) FROM BOXES WHERE (ScanState=" & CStr(4) & ") AND " & D
+                sql = "SELECT COUNT(*) FROM BOXES WHERE (ScanState=" & CStr(ScanStates.StateLoaded) & ") AND " & D
                 cmd = New OleDbCommand(sql, dbConn)
                 cnt = CInt(cmd.ExecuteScalar())
                 If cnt > 0 Then exists = True
@@ -313,7 +313,7 @@ Partial Public Class clsDataAccess
         Try
             ' Only rows with ScanState 6 count; a box with the same address in any other state is
             ' not a conflict.
-            sql = "SELECT COUNT(*) FROM BOXES WHERE (IPAddress='" & FixString(IPAddr) & "') AND (ScanState=" & CStr(6) & ")"
+            sql = "SELECT COUNT(*) FROM BOXES WHERE (IPAddress='" & FixString(IPAddr) & "') AND (ScanState=" & CStr(ScanStates.StateIPConflict) & ")"
             cmd = New OleDbCommand(sql, dbConn)
             cnt = CInt(cmd.ExecuteScalar())
             If cnt > 0 Then exists = True
@@ -370,7 +370,7 @@ Partial Public Class clsDataAccess
         Try
             ' True only when the box is flagged for update and is in the same loaded state (4)
             ' used by GetAllMacs.
-            sql = "SELECT MacNum FROM BOXES WHERE (MacNum='" & FixString(MacNum) & "') AND (UpdateRequired=True) AND (ScanState=" & CStr(4) & ")"
+            sql = "SELECT MacNum FROM BOXES WHERE (MacNum='" & FixString(MacNum) & "') AND (UpdateRequired=True) AND (ScanState=" & CStr(ScanStates.StateLoaded) & ")"
             cmd = New OleDbCommand(sql, dbConn)
             ER = CStr(cmd.ExecuteScalar())
             If Len(ER) > 0 Then Exists = True
@@ -559,7 +559,7 @@ Partial Public Class clsDataAccess
             MacNums.Clear()
 
             If LoadedOnly Then
-                sql = "SELECT MacNum FROM BOXES WHERE ScanState=" & CStr(4) & " ORDER BY MacNum"
+                sql = "SELECT MacNum FROM BOXES WHERE ScanState=" & CStr(ScanStates.StateLoaded) & " ORDER BY MacNum"
             Else
                 sql = "SELECT MacNum FROM BOXES ORDER BY MacNum"
             End If

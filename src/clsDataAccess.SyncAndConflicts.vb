@@ -57,7 +57,7 @@ Partial Public Class clsDataAccess
                     'get the number of group entries of enabled boxes
                     strQuery = "SELECT B.MacNum, COUNT(G.GroupID) AS NumEntries FROM " & _
                                 "BOXES AS B LEFT JOIN GROUPS AS G ON B.MacNum=G.MacNum " & _
-                                "WHERE (B.ScanState=" & 4 & ") AND " & strCondition & " " & _
+                                "WHERE (B.ScanState=" & ScanStates.StateLoaded & ") AND " & strCondition & " " & _
                                 "GROUP BY B.MacNum ORDER BY B.MacNum"
 
                     'fill the dataset with the adapter
@@ -288,7 +288,7 @@ Partial Public Class clsDataAccess
                     'get the number of cid ringing entries of enabled boxes
                     strQuery = "SELECT B.MacNum, COUNT(C.FromMin) AS NumEntries FROM " & _
                                 "BOXES AS B LEFT JOIN CIDRINGING AS C ON B.MacNum=C.MacNum " & _
-                                "WHERE (B.ScanState=" & 4 & ") AND " & strCondition & " " & _
+                                "WHERE (B.ScanState=" & ScanStates.StateLoaded & ") AND " & strCondition & " " & _
                                 "GROUP BY B.MacNum ORDER BY B.MacNum"
 
                     'fill the dataset with the adapter
@@ -510,7 +510,7 @@ Partial Public Class clsDataAccess
                     'get the number of code translation entries of enabled boxes
                     strQuery = "SELECT B.MacNum, COUNT(C.DialCode) AS NumEntries FROM " & _
                                 "BOXES AS B LEFT JOIN CODETRANS AS C ON B.MacNum=C.MacNum " & _
-                                "WHERE (B.ScanState=" & 4 & ") AND " & strCondition & " " & _
+                                "WHERE (B.ScanState=" & ScanStates.StateLoaded & ") AND " & strCondition & " " & _
                                 "GROUP BY B.MacNum ORDER BY B.MacNum"
 
                     'fill the dataset with the adapter
@@ -707,7 +707,7 @@ Partial Public Class clsDataAccess
                         "(A.IPAddr IN " & _
                         "(SELECT B.IPAddr FROM AllIPSettings AS B GROUP BY B.IPAddr HAVING COUNT(B.IPAddr) > 1)) OR " & _
                         "(A.MacNum IN " & _
-                        "(SELECT C.MacNum FROM BOXES AS C WHERE C.ScanState=" & 6 & ")) " & _
+                        "(SELECT C.MacNum FROM BOXES AS C WHERE C.ScanState=" & ScanStates.StateIPConflict & ")) " & _
                         "ORDER BY A.MacNum"
 
             'create the adapter and dataset, and fill the dataset

@@ -378,7 +378,7 @@ Public Class frmAddSampleDevices
                 EvRandom = New System.Random(CInt(System.DateTime.Now.Ticks And &H7FFFFFFF))
 
                 ' Use the default code length if there are no devices yet.
-                If (dbAccess.GetNumBoxes(4) = 0) Then
+                If (dbAccess.GetNumBoxes(ScanStates.StateLoaded) = 0) Then
                     CURRENT_CODE_LENGTH = 3
                 End If
 
@@ -388,7 +388,7 @@ Public Class frmAddSampleDevices
                     .BoxName = "FACTORY DEFAULT"
                     .ToolVersMajor = WhoAmIVersMajor
                     .ToolVersMinor = WhoAmIVersMinor
-                    .ScanState = 3
+                    .ScanState = ScanStates.StateGotFiles
                     .UpdateRequired = False
                     .ResetRequired = False
                     .LastUpdateName = "local"
@@ -543,7 +543,7 @@ Public Class frmAddSampleDevices
                 ' to 4 only when the files and network data were stored.
                 If FileReadOK AndAlso _
                         dbAccess.UpdateNetworkSampleData(MacNum, BoxRec.IPAddr, NetMask, Gateway) AndAlso _
-                        dbAccess.SetBoxScanState(MacNum, 4) Then
+                        dbAccess.SetBoxScanState(MacNum, ScanStates.StateLoaded) Then
                     GoodExit = True
 
                     ' This runs only after a full success, and its result does not affect

@@ -275,10 +275,10 @@ Partial Public Class frmMaine
 
             dbAccess.GetScanState(BoxNum, ScanState)
 
-            ' Any scan state other than 4 strips every tab except Summary. TabSummary is never
+            ' Any scan state other than StateLoaded strips every tab except Summary. TabSummary is never
             ' removed here, so it is always available as the fallback below.
             Select Case ScanState
-                Case Is <> 4
+                Case Is <> ScanStates.StateLoaded
                     RemoveTab(TabGroups)
                     RemoveTab(TabRelays)
                     RemoveTab(TabInputs)

@@ -244,7 +244,7 @@ Public Class frmNetworkGlobal
 
             Conditions = New BoxConditions()
             Conditions.UseScanState = True
-            Conditions.ScanState = 4
+            Conditions.ScanState = ScanStates.StateLoaded
 
 			'get list of all boxes from db
 			CondReturn = dbAccess.GetBoxes(Boxes, BoxCount, Conditions)

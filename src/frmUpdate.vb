@@ -191,7 +191,7 @@ Public Class frmUpdate
                 BoxConditions.UseUpdateRequired = True
                 BoxConditions.UseScanState = True
                 ' Only devices flagged as needing an update and with this scan state are fetched.
-                BoxConditions.ScanState = 4
+                BoxConditions.ScanState = ScanStates.StateLoaded
                 MyRet = dbAccess.GetBoxes(Boxes, NumBoxes, BoxConditions)
             End If
             If Not MyRet Then
