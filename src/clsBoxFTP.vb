@@ -315,7 +315,7 @@ Public Class clsBoxFTP
                 myFTP.RemoteHost = IPAddr
                 myFTP.Timeout = FTPTimeout
                 ' FTPMode 1 selects active mode; any other value selects passive.
-                If FTPMode = 1 Then
+                If FTPMode = FTP_ACTIVE Then
                     myFTP.ConnectMode = FTPConnectMode.ACTIVE
                 Else
                     myFTP.ConnectMode = FTPConnectMode.PASV
@@ -621,7 +621,7 @@ Public Class clsBoxFTP
 
                 myFTP.RemoteHost = IPAddr
                 myFTP.Timeout = FTPTimeout
-                If FTPMode = 1 Then
+                If FTPMode = FTP_ACTIVE Then
                     myFTP.ConnectMode = FTPConnectMode.ACTIVE
                 Else
                     myFTP.ConnectMode = FTPConnectMode.PASV
@@ -881,7 +881,7 @@ Public Class clsBoxFTP
                 myLog.LogFile = ""
                 myFTP.RemoteHost = IPAddr
                 myFTP.Timeout = FTPTimeout
-                If FTPMode = 1 Then
+                If FTPMode = FTP_ACTIVE Then
                     myFTP.ConnectMode = FTPConnectMode.ACTIVE
                 Else
                     myFTP.ConnectMode = FTPConnectMode.PASV

@@ -574,7 +574,7 @@ Partial Public Class clsDataAccess
             ' The test is strictly greater than, so a group with exactly 80 members passes and one
             ' with 81 is flagged.
             sSql = "SELECT COUNT(*) FROM (SELECT DialCode, COUNT(*) AS NumMems FROM RELAYGROUPMEMS " & _
-                   "GROUP BY DialCode) AS A WHERE (A.NumMems > " & 80 & ")"
+                   "GROUP BY DialCode) AS A WHERE (A.NumMems > " & MAX_RELAY_GROUP_ITEMS & ")"
             dbCmd = New OleDbCommand(sSql, dbConn)
             ccTot = CInt(dbCmd.ExecuteScalar())
             If ccTot > 0 Then MaxValue = True

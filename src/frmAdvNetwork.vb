@@ -59,8 +59,8 @@ Public Class frmAdvNetwork
             If Len(sVal) > 0 Then
                 ' The 20-address limit is checked before validation, and SetButtonStates also
                 ' disables adding at 20.
-                If lbBroadAddr.Items.Count >= 20 Then
-                    sMsg = "A max of " & 20 & " subnet broadcast addresses can be used."
+                If lbBroadAddr.Items.Count >= MAX_BROAD_SUBNETS Then
+                    sMsg = "A max of " & MAX_BROAD_SUBNETS & " subnet broadcast addresses can be used."
                     MsgBox(sMsg, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Max Reached")
                     Exit Try
                 End If
@@ -348,7 +348,7 @@ Public Class frmAdvNetwork
                 cmdDelete.Enabled = True
             End If
 
-            If lbBroadAddr.Items.Count = 20 Then
+            If lbBroadAddr.Items.Count = MAX_BROAD_SUBNETS Then
                 cmdAdd.Enabled = False
                 txtBroadAddr.Enabled = False
                 ' Clearing the text at the limit keeps OK from prompting to add an address that

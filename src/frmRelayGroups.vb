@@ -299,9 +299,9 @@ Public Class frmRelayGroups
                         ' the conflict marking the group showed before.
                         .SubItems(CodeCol).ForeColor = SystemColors.WindowText
                         .SubItems(NameCol).ForeColor = SystemColors.WindowText
-                        ' The limit of 80 also appears in AddListItem and in the SetRelaysExceeded
-                        ' message, so all three must change together.
-                        If TotalMembers > 80 Then
+                        ' AddListItem and the SetRelaysExceeded message use the same
+                        ' MAX_RELAY_GROUP_ITEMS limit.
+                        If TotalMembers > MAX_RELAY_GROUP_ITEMS Then
                             .SubItems(MemCol).ForeColor = Color.Red
                         Else
                             .SubItems(MemCol).ForeColor = SystemColors.WindowText
@@ -582,7 +582,7 @@ Public Class frmRelayGroups
                 ' 80 relays.
                 NewItem.SubItems(CodeCol).ForeColor = Color.Red
             End If
-            If NumMembers > 80 Then
+            If NumMembers > MAX_RELAY_GROUP_ITEMS Then
                 NewItem.SubItems(MemCol).ForeColor = Color.Red
             End If
 
@@ -948,7 +948,7 @@ Public Class frmRelayGroups
             'is exceeded
             If dbAccess.RelayGroupMemsExceeded() Then
                 ErrorProvider1.SetError(lvCodes, "Relay groups exist that contain more " _
-                    & "than the max of " & CStr(80) _
+                    & "than the max of " & CStr(MAX_RELAY_GROUP_ITEMS) _
                     & " individual relays.")
             Else
                 'clear any flag for display
