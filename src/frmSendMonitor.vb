@@ -435,30 +435,30 @@ Partial Public Class frmSendMonitor
                     ' exclamation and a communications error.
                     Select Case retVal
 
-                        Case 1
+                        Case MON_SEND_SUCCESS
 
                             msgStr = "The monitor data was successfully sent to the given host."
                             pfStyle = vbOKOnly Or vbInformation
                             pfCaption = "Send Complete"
 
-                        Case 2
+                        Case MON_FILE_MISSING
 
                             msgStr = "The monitor data file could not be found or sent at this time."
                             pfCaption = "File Error"
 
-                        Case 3
+                        Case MON_CONNECT_FAIL
 
                             msgStr = "The attempt to connect to the remote host was unsuccessful."
 
-                        Case 4
+                        Case MON_LOGIN_FAIL
 
                             msgStr = "The attempt to login to the remote host was unsuccessful.  Please verify the User Name and Password."
 
-                        Case 5
+                        Case MON_CHMODE_FAIL
 
                             msgStr = "The attempt to change the mode of the FTP connection failed."
 
-                        Case 6
+                        Case MON_CHDIR_FAIL
 
                             msgStr = "The attempt to navigate to the remote path was unsuccessful."
 
@@ -470,7 +470,7 @@ Partial Public Class frmSendMonitor
 
                     ' The extended error text is appended only on failure and only when one was
                     ' returned.
-                    If retVal <> 1 AndAlso errStr.Length > 0 Then
+                    If retVal <> MON_SEND_SUCCESS AndAlso errStr.Length > 0 Then
 
                         msgStr &= vbNewLine & vbNewLine & "Extended Error:  " & errStr
 

@@ -106,7 +106,7 @@ Public Class frmStaticCache
                         ' Device types 7 and 8 are kept out of the drop-down. GetDevTypeDesc and
                         ' SelectDeviceType only search this drop-down, so entries with these types
                         ' show as red "Unknown" and cannot be picked through cmdSelect.
-                        If DevTypes(I).DevType = 7 Or DevTypes(I).DevType = 8 Then LoadOK = False
+                        If DevTypes(I).DevType = DeviceTypes.DevFeatureServer Or DevTypes(I).DevType = DeviceTypes.DevAsterisk Then LoadOK = False
                         If LoadOK Then cboDevType.Items.Add(DevTypes(I))
                     Next I
                     cboDevType.SelectedIndex = 0
