@@ -379,7 +379,7 @@ Public Class frmAddSampleDevices
 
                 ' Use the default code length if there are no devices yet.
                 If (dbAccess.GetNumBoxes(ScanStates.StateLoaded) = 0) Then
-                    CURRENT_CODE_LENGTH = 3
+                    CURRENT_CODE_LENGTH = DEF_DIALCODE_LENGTH
                 End If
 
                 ' Get the DB record for this new box.

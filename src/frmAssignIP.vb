@@ -269,7 +269,7 @@ Public Class frmAssignIP
                 ' the final message appears.
                 If NeedsReset Then
                     UpdateMsgText("Please wait while modified devices are reset.", Me.AssignColor)
-                    milliseconds(20000)
+                    milliseconds(TIME_FOR_RESET)
                 End If
 
                 ' HaveAddrs comes from SetDeviceIPData, is cleared when a database update fails, and

@@ -527,7 +527,7 @@ Partial Public Class frmFirmwareProgram
                     ' This runs on the programming thread, so the form keeps drawing during the 20
                     ' second pause. Close stays disabled until ProgrammingComplete runs. The pause
                     ' is skipped when no device succeeded.
-                    Thread.Sleep(20000)
+                    Thread.Sleep(TIME_FOR_RESET)
                 End If
             End If
 

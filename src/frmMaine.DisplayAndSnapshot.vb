@@ -443,7 +443,7 @@ DoReset:
                 Me.mnuSnapshotMode.Text = "Enter Snapshot &Mode"
                 Me.mnuAddSampleDevices.Enabled = False
                 Me.Text = WhoAmITitle
-                CURRENT_CODE_LENGTH = 3
+                CURRENT_CODE_LENGTH = DEF_DIALCODE_LENGTH
                 dbAccess.DeleteAllBoxes()
                 dbAccess.WriteToolVersion(WhoAmIVersion)
                 Me.RefreshDisplay(True, True, True, True)

@@ -40,7 +40,7 @@ Public Class DatabaseTests
         Box.BoxName = "LOBBY"
         Box.Model = "VIP-PAGE"
         Box.Channels = 1
-        Box.ScanState = 4
+        Box.ScanState = ScanStates.StateLoaded
         Box.LastUpdateName = "local"
         Box.LastUpdateTime = ""
         Box.StartupRev = "1.00"

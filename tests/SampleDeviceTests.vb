@@ -22,14 +22,14 @@ Public Class SampleDeviceTests
             Assert.True(dbAccess.GetAllModelInfo(Models, NumModels))
             Dim Model As dbModelInfo = Array.Find(Models, Function(m) m IsNot Nothing AndAlso m.DevType = DeviceTypes.DevPage)
             Rec.MacNum = "FF-FF-FF-00-00-01" : Rec.IPAddr = "127.0.0.21" : Rec.BoxName = "FACTORY DEFAULT"
-            Rec.ScanState = 3 : Rec.LastUpdateName = "local" : Rec.LastUpdateTime = "" : Rec.StartupRev = "1.00"
+            Rec.ScanState = ScanStates.StateGotFiles : Rec.LastUpdateName = "local" : Rec.LastUpdateTime = "" : Rec.StartupRev = "1.00"
             Rec.Model = Model.Model : Rec.DevType = Model.DevType
             Rec.Channels = Model.Channels : Rec.Inputs = Model.Inputs : Rec.Relays = Model.Relays
             Assert.True(dbAccess.AddBox(Rec))
 
             Assert.True(ReadAllFiles(Rec.MacNum, DefFilePath, Rec.DevType, False, False, IsUpdate))
             Assert.True(dbAccess.UpdateNetworkSampleData(Rec.MacNum, Rec.IPAddr, "255.0.0.0", "127.0.0.1"))
-            Assert.True(dbAccess.SetBoxScanState(Rec.MacNum, 4))
+            Assert.True(dbAccess.SetBoxScanState(Rec.MacNum, ScanStates.StateLoaded))
 
             Assert.False(IsUpdate)
             Assert.True(dbAccess.GetBox(Box, Rec.MacNum))
