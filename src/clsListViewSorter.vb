@@ -189,7 +189,9 @@ Public Class ListViewItemComparer
         Return result
     End Function
 
-    ' A row with fewer sub-items than the sort column sorts as an empty cell.
+    ''' <summary>
+    ''' A row with fewer sub-items than the sort column sorts as an empty cell.
+    ''' </summary>
     Private Function GetSubItemText(ByVal item As Object) As String
         Dim lvi As ListViewItem = DirectCast(item, ListViewItem)
         If m_col < lvi.SubItems.Count Then

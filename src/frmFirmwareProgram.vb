@@ -340,7 +340,8 @@ Partial Public Class frmFirmwareProgram
         Try
             Try
                 ' This runs on the UI thread, passed over from the thread that finished
-                ' ProgramFirmware. If EndInvoke throws, Success stays False and the error message is shown.
+                ' ProgramFirmware. If EndInvoke throws, Success stays False and the error message
+                ' is shown.
                 Success = m_Deleg.EndInvoke(ar)
             Catch ex As Exception
                 Const PROC_NAME As String = MODULE_NAME & ".ProgramComplete.EndInvoke"
